@@ -1,0 +1,51 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents resultscontextmenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents recyclemenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents smovemenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents serasemenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FPmenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents huhmenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents redactmenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents toolstrip_run As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolstrip_exit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportWizardToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScanWizardToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CreateUpdatesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CheckForUpdatesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mustkeepitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents copyclipmenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents opennativeappitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents redactall As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents change_db_pass As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ManageFalsePositivesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CommentThisSessionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents gotofoldermenuitem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents resultsview As System.Windows.Forms.TreeView
+    Friend WithEvents StatusStrip2 As System.Windows.Forms.StatusStrip
+    Friend WithEvents toolstrip_context_label As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents toolstrip_context_prehit As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents toolstrip_context_hit As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents toolstrip_context_posthit As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents button_DetailView As System.Windows.Forms.ToolStripButton
+    Friend WithEvents StartScanToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton3 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
+End Class
