@@ -71,7 +71,7 @@ namespace Elrelor.Regexes
 					track[--trackPos] = 3;
 					stack[--stackPos] = pos;
 					track[--trackPos] = 1;
-					if (pos > textBeg && RegexRunner.CharInClass(text[--pos], ""))
+					if (pos > textBeg && RegexRunner.CharInClass(text[--pos], "\0\u0002\u000B-.\0\u0002\u0004\u0005\u0003\u0001\u0006\t\u0013\0\t"))
 					{
 						temp = stack[stackPos++];
 						this.Capture(1, temp, pos);
@@ -229,7 +229,7 @@ namespace Elrelor.Regexes
 					track[--trackPos] = 10;
 					stack[--stackPos] = pos;
 					track[--trackPos] = 1;
-					if (pos < textEnd && RegexRunner.CharInClass(text[pos++], ""))
+					if (pos < textEnd && RegexRunner.CharInClass(text[pos++], "\0\u0002\u000B-.\0\u0002\u0004\u0005\u0003\u0001\u0006\t\u0013\0\t"))
 					{
 						temp = stack[stackPos++];
 						this.Capture(6, temp, pos);

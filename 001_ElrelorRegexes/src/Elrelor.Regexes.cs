@@ -45,7 +45,7 @@ namespace Elrelor.Regexes {
                         stack[--stackPos] = textPos;
                         track[--trackPos] = 1;
                         step = Step.Backtrack;
-                        if (textPos <= textBeg || !CharInClass(text[--textPos], "\0")) break;
+                        if (textPos <= textBeg || !CharInClass(text[--textPos], "\0\u0002\u000A-.\0\u0002\u0004\u0005\u0003\u0001\u0006\t\u0013\0")) break;
                         value = stack[stackPos++];
                         Capture(1, value, textPos);
                         track[--trackPos] = value;
@@ -160,7 +160,7 @@ namespace Elrelor.Regexes {
                         track[--trackPos] = 10;
                         stack[--stackPos] = textPos;
                         track[--trackPos] = 1;
-                        if (textPos >= textEnd || !CharInClass(text[textPos++], "\0")) break;
+                        if (textPos >= textEnd || !CharInClass(text[textPos++], "\0\u0002\u000A-.\0\u0002\u0004\u0005\u0003\u0001\u0006\t\u0013\0")) break;
                         value = stack[stackPos++];
                         Capture(6, value, textPos);
                         track[--trackPos] = value;
@@ -480,7 +480,7 @@ namespace Elrelor.Regexes {
                         stack[--stackPos] = textPos;
                         track[--trackPos] = 1;
                         step = Step.Backtrack;
-                        if (textPos <= textBeg || !CharInClass(text[--textPos], "\0")) break;
+                        if (textPos <= textBeg || !CharInClass(text[--textPos], "\0\u0002\u000B-.\0\u0002\u0004\u0005\u0003\u0001\u0006\t\u0013\0\t")) break;
                         value = stack[stackPos++];
                         Capture(1, value, textPos);
                         track[--trackPos] = value;
@@ -595,7 +595,7 @@ namespace Elrelor.Regexes {
                         track[--trackPos] = 10;
                         stack[--stackPos] = textPos;
                         track[--trackPos] = 1;
-                        if (textPos >= textEnd || !CharInClass(text[textPos++], "\0")) break;
+                        if (textPos >= textEnd || !CharInClass(text[textPos++], "\0\u0002\u000B-.\0\u0002\u0004\u0005\u0003\u0001\u0006\t\u0013\0\t")) break;
                         value = stack[stackPos++];
                         Capture(6, value, textPos);
                         track[--trackPos] = value;

@@ -39,6 +39,7 @@ Partial Public Class DetailViewForm
         "Ctrl+C - Copy to clipboard"
     Dim sortcolumn As Integer = -1
     Dim fileSortColumn As Integer = -1
+    Dim sortTypeIdentifier As New Label
     Dim sortListViewByNum As New ListViewNumberSorter
     Dim holdFileResultChanges As Boolean = False
     Dim shiftKeyDown As Boolean = False

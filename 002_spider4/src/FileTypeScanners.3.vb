@@ -35,13 +35,6 @@ Partial Module FileTypeScanners
 #Region "Microsoft Access"
 
     ''' <summary>
-    ''' Holds the OLE DB provider name that goes verbatim after "Provider=" in the connection
-    ''' strings below. Nothing or an empty string means no provider was found, and every OLE DB scan
-    ''' then falls back to scan().
-    ''' </summary>
-    Public foundOLEDbProvider As String
-
-    ''' <summary>
     ''' Reads every table and view of an Access file row by row, then the SQL text of each query
     ''' definition, and matches the text against the search patterns. If no usable provider is set
     ''' or any step throws, the result of scan() on the original path is returned instead.

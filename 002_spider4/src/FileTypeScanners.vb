@@ -3,6 +3,7 @@ Imports System.IO
 Imports System.ComponentModel
 Imports System.Text
 Imports System.DirectoryServices.ActiveDirectory
+Imports spider4.PluginAdmin
 
 Partial Friend Module FileTypeScanners
 
@@ -13,6 +14,11 @@ Partial Friend Module FileTypeScanners
     'Enum for MIME processing
     Private MIMEWork As MIMEDispo = MIMEDispo.cleared
     Private MIMEFilename As String = ""
+    ''' <summary>
+    ''' Holds the OLE DB provider name that goes verbatim after "Provider=" in the connection
+    ''' strings below. Nothing or an empty string means no provider was found, and every OLE DB scan
+    ''' then falls back to scan().
+    ''' </summary>
     Public foundOLEDbProvider As String = ""
 
     '################################################################################################

@@ -93,7 +93,7 @@ Partial Public Class Form1
 
 
 
-    Friend WithEvents AboutCUSpiderToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents AboutAlmeNiaToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents OnlineHelpToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents SaveScanToolStripMenuItem As ToolStripMenuItem
 

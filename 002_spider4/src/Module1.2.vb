@@ -234,7 +234,7 @@ Partial Module Module1
         sDebugPrint("Scan Settings-D1: " & GetConfigState() & " // SpiderScanAll: " & SpiderScanAll)
         Dim attribs As Long = 0 'important
         Dim path As String = ""
-        Dim lastScan As Date = Convert.ToDateTime("01/01/0001")
+        Dim lastScan As Date = System.Convert.ToDateTime("01/01/0001")
         Dim lastonscreen As Date = lastScan
         Dim retbool As Boolean
         Dim moz_mail As New Regex(My.Resources.MOZ_MAIL, RegexOptions.IgnoreCase Or RegexOptions.Compiled)

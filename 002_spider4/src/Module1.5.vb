@@ -14,12 +14,6 @@ Imports spider4.SpiderDatagrid
 
 Partial Public Module Module1
 
-    Public EncryptScans, _
-        DecryptScans, _
-        EncryptFPdb As EncryptScanBy
-    Public KeepExts As Hashtable, SkipExts As Hashtable, _
-        SkipPaths As Hashtable, SkipPaths2Globs As Hashtable, _
-        SkipContentRegex As Hashtable, SkipContentTypes As Hashtable
 
     ''' <summary>
     ''' Loads every setting from the file at path into the module-level fields. The order
@@ -350,7 +344,7 @@ Partial Public Module Module1
                 Dim regexlist As New ArrayList
                 ' Each custom pattern carries exactly one regex entry, named after the pattern
                 ' with "_Regex" appended.
-                regexlist.Add(New RegexEntry(Nothing, search_pattern_regex, search_pattern_name & "_Regex", search_pattern_regex_validator, search_pattern_regex_validator_extras))
+                regexlist.Add(New RegexEntry(Nothing, search_pattern_regex, search_pattern_name & "_Regex", search_pattern_regex_validator, search_pattern_regex_validator_extras, RegexOptions.None))
                 searchPatternHolder.addPattern(New searchPatternDesc(search_pattern_name, search_pattern_description, regexlist, search_pattern_min_hitcount, _
                                                                      search_pattern_max_hitcount, (search_pattern_greedy_max <> 0), search_pattern_density_samplesize, (search_pattern_greedy_density <> 0), _
                                                                      search_pattern_bloom_enabled, bloomopt, search_pattern_requires_word_break, search_pattern_enabled))

@@ -156,7 +156,7 @@ Partial Public Module Module1
     ''' <summary>
     ''' Both dates equal Date.MinValue.
     ''' </summary>
-    Public Match_Time As New FileTimeMatch(Convert.ToDateTime("01/01/0001"), Convert.ToDateTime("01/01/0001"), DateMatch.cleared)
+    Public Match_Time As New FileTimeMatch(System.Convert.ToDateTime("01/01/0001"), System.Convert.ToDateTime("01/01/0001"), DateMatch.cleared)
     Public MyArgs As New CommandLineOpts
     Public MyHTTPOpts As New LogHTTPOpts("PUT", "", "", "", "")
 
@@ -229,7 +229,7 @@ Partial Public Module Module1
     Public Sub garbageDump2()
     End Sub
 
-    Public Function fusConstructor(ByVal updateType As formObjectType, ByVal obj_array() As Object) As formUpdateStruct
+    Public Function fusConstructor(ByVal updateType As formObjectType, ByVal ParamArray obj_array() As Object) As formUpdateStruct
         fusConstructor.updateType = updateType
         fusConstructor.data_array = obj_array
     End Function

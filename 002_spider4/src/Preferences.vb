@@ -68,8 +68,10 @@ Partial Public Class Preferences
     ''' </summary>
     Dim InitialFPdbEncryptMode As String = Module1.EncryptFPdb
     Dim InitialOpts As String = ""
-    Dim bf_options As BloomFilter = Nothing
+    Dim bf_options As BloomFilterOpt = Nothing
     Dim customPattern_OldName As String = ""
+    Private components As System.ComponentModel.IContainer
+    Dim hold_KeepExts, hold_SkipExts, hold_SkipPaths, hold_SkipContentTypes As Hashtable
     ''' <summary>
     ''' Building the form also marks it as open module-wide and, under command-line overrides, warns
     ''' before the window is shown.

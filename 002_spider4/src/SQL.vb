@@ -346,7 +346,7 @@ Module [SQL]
     ''' SHA-1 hex of the keyfile chosen by EncryptFPdb. A missing keyfile returns Nothing and leaves
     ''' cnnFP unchanged.
     ''' </summary>
-    Public Function createFPhandle(ByVal path As String, ByVal passpath As String) As SQLiteConnection
+    Public Function createFPhandle(ByVal path As String, Optional ByVal passpath As String = "") As SQLiteConnection
         sDebugPrint("createFPHandle -> " & path)
         Dim entropy_path As String = entropy_file
         Dim bNewDB As Boolean = False
@@ -2247,7 +2247,7 @@ Module [SQL]
             ' timestamp, cue and context with no separators. Identical hits recorded in the same
             ' second get the same hithash.
             Dim seedstr As String = path & hit & hittype.GetHashCode & matchtype.GetHashCode & tmpdate & cue & context
-            Dim hitmd5 As New Security.Cryptography.MD5CryptoServiceProvider
+            Dim hitmd5 As New MD5CryptoServiceProvider
             Dim bhit As Byte() = System.Text.Encoding.UTF8.GetBytes(seedstr)
             Dim hasbyte As Byte() = hitmd5.ComputeHash(bhit)
             hitmd5 = Nothing
