@@ -561,6 +561,7 @@ Partial Public Class Form1
             If Not SpiderIncrementalDispo = IncrementalDispo.[Nothing] Then
                 NoAction = False    'flag says: Load previous scan results into TreeView
                 SpiderScanType = ScanType.Incremental
+                SpiderScanState = ScanState.Paused
 
                 AlreadyRan = True 'remember! If previous search has already been ran and been loaded, we don't want to load it twice!
             Else

@@ -53,7 +53,7 @@ Module IncrementalSearcher
         Return out
     End Function
 
-    Private Function getDrivesToScan() As ArrayList
+    Friend Function getDrivesToScan() As ArrayList
         Dim output As New ArrayList
         Dim getDrives() As String
         Dim driveonly As ManagementObject

@@ -504,7 +504,7 @@ Partial Module Module1
             PassedArgOpts = PassedArgOpts Xor Opt
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal Opt As ArgOpts)
+        Default Public ReadOnly Property GetArgOpt(ByVal Opt As ArgOpts)
             Get
                 ' True only when every bit in Opt is set, so an Opt that combines several flags
                 ' needs all of them. An Opt equal to zero always reads True.
@@ -512,6 +512,12 @@ Partial Module Module1
                     Return True
                 End If
                 Return False
+            End Get
+        End Property
+
+        Public ReadOnly Property Item(ByVal Opt As ArgOpts) As Boolean
+            Get
+                Return GetArgOpt(Opt)
             End Get
         End Property
 
