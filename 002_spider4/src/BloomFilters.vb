@@ -169,35 +169,4 @@ Public Module BloomFilters
         Return sb.ToString
     End Function
 
-    ''' <summary>
-    ''' Writes the filter file for a list of known values, normalised by opts, sized for about one
-    ''' false positive in a thousand. Returns False when the file cannot be written.
-    ''' </summary>
-    Public Function buildBloomFile(ByVal fileName As String, ByVal values As IEnumerable(Of String), ByVal opts As BloomFilterOpt) As Boolean
-        Dim normalised As New List(Of String)
-        For Each v As String In values
-            If Not String.IsNullOrEmpty(v) Then normalised.Add(normaliseBloomValue(v, opts))
-        Next
-        ' m = -n ln(p) / (ln 2)^2 bits and k = (m / n) ln 2 hashes for p = 0.001.
-        Dim n As Integer = Math.Max(normalised.Count, 1)
-        ' At least 1024 bits, so that short lists are not crowded into a few bytes.
-        Dim m As Integer = Math.Max(1024, CInt(Math.Ceiling(-n * Math.Log(0.001) / (Math.Log(2) ^ 2))))
-        Dim k As Integer = Math.Max(1, CInt(Math.Round(m / n * Math.Log(2))))
-        Dim filter As New BloomBitFilter(m, k)
-        For Each v As String In normalised
-            filter.Add(v)
-        Next
-        Try
-            Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(fileName)))
-            filter.Save(fileName)
-        Catch ex As Exception
-            sDebugPrint("buildBloomFile -> unable to write " & fileName & ": " & ex.ToString)
-            Return False
-        End Try
-        SyncLock bloomTable.SyncRoot
-            bloomTable(fileName) = filter
-        End SyncLock
-        Return True
-    End Function
-
 End Module

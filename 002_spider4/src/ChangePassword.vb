@@ -94,6 +94,8 @@ Public Class ChangePassword
                     Exit Sub
                 End If
                 cnn.ChangePassword(newKey)
+                ' Save Scan As reopens the scan with the key SQL keeps, so it must be the new one.
+                SQL.entropy = newKey
             End If
         Catch ex As SQLiteException
             MsgBox("Unable to change the database key: " & ex.Message, MsgBoxStyle.Critical, My.Resources.OUR_NAME)
@@ -110,7 +112,7 @@ Public Class ChangePassword
                 MsgBox("The Global Ignore database now uses the new keyfile, but the configuration could not be saved. Choose the keyfile again in Preferences.", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
             End If
         End If
-        MsgBox("Database key changed.", MsgBoxStyle.Information, My.Resources.OUR_NAME)
+        DiscreetBox("Database key changed.", MsgBoxStyle.Information, My.Resources.OUR_NAME)
         Me.Close()
     End Sub
 

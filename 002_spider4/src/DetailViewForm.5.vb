@@ -120,11 +120,11 @@ Partial Public Class DetailViewForm
         MsgBox(Me.ActiveControl.Name)
     End Sub
 
-    Private Sub ListView1_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs)
+    Private Sub ListView1_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles ListView1.ItemCheck
 
     End Sub
 
-    Private Sub ListView1_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs)
+    Private Sub ListView1_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs) Handles ListView1.ItemChecked
         toggleButtonAbility()
     End Sub
 
@@ -190,7 +190,7 @@ Partial Public Class DetailViewForm
         End Try
     End Sub
 
-    Private Sub toolstrip_file_open_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolstrip_file_open_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolstrip_file_open.Click
         Dim hits As ListView.SelectedListViewItemCollection
         Dim item As ListViewItem
         Dim path As String = ""
@@ -237,7 +237,7 @@ Partial Public Class DetailViewForm
 
     End Sub
 
-    Private Sub toolstrip_file_folder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolstrip_file_folder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolstrip_file_folder.Click
         Dim hits As ListView.SelectedListViewItemCollection
         Dim item As ListViewItem
         Dim targetPath As String = ""
@@ -269,7 +269,7 @@ Partial Public Class DetailViewForm
         End If
     End Sub
 
-    Private Sub RedactHighlightedToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub RedactHighlightedToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RedactHighlightedToolStripMenuItem.Click
         ' The index is captured before the file list is rebuilt below, so the same position can be
         ' reselected afterwards.
         Dim filepath_idx As Integer = listView_FileList.SelectedItems(0).Index
@@ -393,7 +393,7 @@ Partial Public Class DetailViewForm
         End If
     End Sub
 
-    Private Sub toolstrip_hit_huh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolstrip_hit_huh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolstrip_hit_huh.Click
         Dim hits As ListView.SelectedListViewItemCollection
         Dim item As ListViewItem
         Dim location As String = ListView1.SelectedItems(0).SubItems(0).Text
@@ -464,7 +464,7 @@ Partial Public Class DetailViewForm
         End Try
     End Sub
 
-    Private Sub toolstrip_copy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolstrip_copy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToolStripMenuItem.Click
         Dim hits As ListView.SelectedListViewItemCollection
         Dim item As ListViewItem
         Dim location As String = ListView1.SelectedItems(0).SubItems(0).Text

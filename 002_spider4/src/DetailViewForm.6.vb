@@ -8,19 +8,19 @@ Partial Public Class DetailViewForm
 
 #Region " Page Effects "
 
-    Private Sub label_SelectAll_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub label_SelectAll_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles label_SelectAll.MouseUp
         label_SelectAll.Font = myFontNormal
     End Sub
-    Private Sub label_SelectNone_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub label_SelectNone_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles label_SelectNone.MouseDown
         label_SelectNone.Font = myFontBold
     End Sub
-    Private Sub label_SelectNone_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub label_SelectNone_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles label_SelectNone.MouseUp
         label_SelectNone.Font = myFontNormal
     End Sub
-    Private Sub label_SelectInverse_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub label_SelectInverse_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles label_SelectInverse.MouseDown
         label_SelectInverse.Font = myFontBold
     End Sub
-    Private Sub label_SelectInverse_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub label_SelectInverse_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles label_SelectInverse.MouseUp
         label_SelectInverse.Font = myFontNormal
     End Sub
 
@@ -33,7 +33,7 @@ Partial Public Class DetailViewForm
     ''' handled one by one through a dialog, and failures are collected and shown together. The list
     ''' is then reloaded and the selection restored near its old position.
     ''' </summary>
-    Private Sub FalsePositiveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FalsePositiveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FalsePositiveToolStripMenuItem.Click
 
         ' display message only if a file is selected.
         Dim NItemsSelected As Integer = Me.listView_FileList.SelectedItems.Count
@@ -229,11 +229,11 @@ Partial Public Class DetailViewForm
 
 #Region " File List Selection "
 
-    Private Sub ListView1_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs)
+    Private Sub ListView1_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListView1.ItemSelectionChanged
         Me.toggleButtonAbility()
     End Sub
 
-    Private Sub button_NextFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub button_NextFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_NextFile.Click
         If Not button_NextFile.Enabled Then Exit Sub
 #Region " Redaction Page "
         ' Tab indexes 0 to 4 map to the file list, false positives, redacted, securely erased and
@@ -321,7 +321,7 @@ Partial Public Class DetailViewForm
         Me.toggleButtonAbility()
     End Sub
 
-    Private Sub button_PrevFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub button_PrevFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_PrevFile.Click
         If Not button_PrevFile.Enabled Then Exit Sub
 #Region " Redaction Page "
         If Me.tabCtrl_FileView.SelectedIndex = 0 Then
@@ -409,7 +409,7 @@ Partial Public Class DetailViewForm
         Me.Close()
     End Sub
 
-    Private Sub RedactCheckedToolStripMenuItem_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RedactCheckedToolStripMenuItem_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RedactCheckedToolStripMenuItem.EnabledChanged
         ' The drop-down stays enabled while either of its two items is enabled. Both
         ' EnabledChanged handlers run the same test, so a change to either item updates it.
         If Me.RedactHighlightedToolStripMenuItem.Enabled Or Me.RedactCheckedToolStripMenuItem.Enabled Then
@@ -418,7 +418,7 @@ Partial Public Class DetailViewForm
         End If
     End Sub
 
-    Private Sub RedactHighlightedToolStripMenuItem_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RedactHighlightedToolStripMenuItem_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RedactHighlightedToolStripMenuItem.EnabledChanged
         If Me.RedactHighlightedToolStripMenuItem.Enabled Or Me.RedactCheckedToolStripMenuItem.Enabled Then
             Me.toolstrip_hit_redact.Enabled = True
         Else : Me.toolstrip_hit_redact.Enabled = False
@@ -456,11 +456,11 @@ Partial Public Class DetailViewForm
     ''' Pages are bounded by row IDs, not offsets. The previous page is read below first_rowID and
     ''' the next page above last_rowID.
     ''' </summary>
-    Private Sub button_PrevPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub button_PrevPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_PrevPage.Click
         If Not button_PrevPage.Enabled Then Exit Sub
         loadFileResults(Me.first_rowID, SQLMatchType.LT)
     End Sub
-    Private Sub button_NextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub button_NextPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_NextPage.Click
         If Not button_NextPage.Enabled Then Exit Sub
         loadFileResults(Me.last_rowID, SQLMatchType.GT)
     End Sub
@@ -469,7 +469,7 @@ Partial Public Class DetailViewForm
 
 #Region " UI ListView "
 
-    Private Sub ListView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub ListView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ListView1.ColumnClick
         ' Clicking a new column starts ascending; clicking the same column again flips the
         ' direction.
         If e.Column <> sortcolumn Then
@@ -486,7 +486,7 @@ Partial Public Class DetailViewForm
         Me.ListView1.ListViewItemSorter = New ListViewItemComparer(e.Column, Me.ListView1.Sorting, sortTypeIdentifier.text)
     End Sub
 
-    Private Sub listView_FileList_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub listView_FileList_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles listView_FileList.ColumnClick
         Debug.Print("FILELIST COLUMN CLICK: " & CStr(e.Column))
 
         ' Same toggle rule as ListView1, tracked through fileSortColumn.
@@ -506,16 +506,16 @@ Partial Public Class DetailViewForm
         Me.listView_FileList.ListViewItemSorter = New ListViewItemComparer(e.Column, Me.listView_FileList.Sorting, sortTypeIdentifier.text)
     End Sub
 
-    Private Sub listView_FileList_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs)
+    Private Sub listView_FileList_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles listView_FileList.ItemSelectionChanged
     End Sub
 
-    Private Sub listView_FileList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub listView_FileList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles listView_FileList.KeyDown
     End Sub
 
     ''' <summary>
     ''' Any key release reloads, so arrow-key moves in the list update the hits shown.
     ''' </summary>
-    Private Sub listView_FileList_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub listView_FileList_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles listView_FileList.KeyUp
 
         ' load the results to show for the most recently clicked file in the filelist
         Me.loadFileResults(0, SQLMatchType.GT)
@@ -587,7 +587,7 @@ Partial Public Class DetailViewForm
     End Sub
 
 #Region "Select All/None/Inverse"
-    Private Sub lbl_FileList_Select_All_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbl_FileList_Select_All_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbl_FileList_Select_All.Click
         ' One reload after the loop replaces per-row updates while every row is selected.
         Me.holdFileResultChanges = True
         Dim i As Integer
@@ -600,25 +600,25 @@ Partial Public Class DetailViewForm
 
     End Sub
 
-    Private Sub lbl_FileList_Select_All_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lbl_FileList_Select_All_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lbl_FileList_Select_All.MouseDown
         Me.lbl_FileList_Select_All.Font = myFontBold
     End Sub
 
-    Private Sub lbl_FileList_Select_All_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbl_FileList_Select_All_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbl_FileList_Select_All.MouseEnter
         Me.Cursor = Cursors.Hand
 
     End Sub
 
-    Private Sub lbl_FileList_Select_All_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbl_FileList_Select_All_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbl_FileList_Select_All.MouseLeave
         Me.Cursor = Cursors.Default
 
     End Sub
 
-    Private Sub lbl_FileList_Select_All_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lbl_FileList_Select_All_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lbl_FileList_Select_All.MouseUp
         Me.lbl_FileList_Select_All.Font = myFontNormal
     End Sub
 
-    Private Sub lbl_FileList_Select_None_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbl_FileList_Select_None_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbl_FileList_Select_None.Click
         ' One reload after the loop replaces per-row updates while every row is deselected.
         Me.holdFileResultChanges = True
         Dim i As Integer
@@ -631,24 +631,24 @@ Partial Public Class DetailViewForm
 
     End Sub
 
-    Private Sub lbl_FileList_Select_None_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lbl_FileList_Select_None_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lbl_FileList_Select_None.MouseDown
         Me.lbl_FileList_Select_None.Font = myFontBold
 
     End Sub
 
-    Private Sub lbl_FileList_Select_None_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbl_FileList_Select_None_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbl_FileList_Select_None.MouseEnter
         Me.Cursor = Cursors.Hand
     End Sub
-    Private Sub lbl_FileList_Select_None_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbl_FileList_Select_None_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbl_FileList_Select_None.MouseLeave
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub lbl_FileList_Select_None_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lbl_FileList_Select_None_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lbl_FileList_Select_None.MouseUp
         Me.lbl_FileList_Select_None.Font = myFontNormal
     End Sub
 #End Region
 
-    Private Sub listView_FileList_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub listView_FileList_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listView_FileList.MouseClick
         Me.loadFileResults(0, SQLMatchType.GT)
         Me.toggleButtonAbility()
     End Sub
@@ -657,7 +657,7 @@ Partial Public Class DetailViewForm
     ''' Removes false-positive marks for the selected rows after one confirmation. Failures are
     ''' collected in one list, and the lists are reloaded afterwards.
     ''' </summary>
-    Private Sub button_UndoFP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub button_UndoFP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_UndoFP.Click
 
         ' display message only if a file is selected.
         Dim NItemsSelected As Integer = Me.listView_FalsePositive_Files.SelectedItems.Count

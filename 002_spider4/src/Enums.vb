@@ -16,8 +16,8 @@ Partial Public Module Module1
         recycled = 128
     End Enum
 
-    ' The default mask CType(1273, LogMask) gives the file columns that the report dialog
-    ' ticks by default: path, the three time stamps, total matches, size, hash and regex.
+    ' The default mask CType(1273, LogMask) (bits 0, 3-7 and 10) gives path, the three time
+    ' stamps, total matches, size and regex; the hash is left to the ReportHashes setting.
     <Flags()> Public Enum LogMask
         cleared = 0
         attrPath = 1

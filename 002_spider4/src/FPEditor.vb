@@ -470,13 +470,13 @@ Public Class FPEditor
 
         Debug.Print("About to grab keys")
         ' Only false-positive paths are passed to AddGlobalFP here; the must-keep tables are not
-        ' iterated. The glob argument is an empty string in this save.
+        ' iterated. IsFP matches paths by the glob, and an empty glob would match every file.
         Dim lKeys As ICollection = FPPaths.Keys
         Debug.Print("About to enter key loop")
         For Each key As String In lKeys
             Debug.Print("key loop")
             Debug.Print("   iteration = " & key)
-            AddGlobalFP(key, "", FPSHA1(key), FPObserved(key))
+            AddGlobalFP(key, path2glob(key), FPSHA1(key), FPObserved(key))
 
         Next
         loadedFP = destfilename
@@ -638,7 +638,7 @@ Public Class FPEditor
             sqlcommand.Parameters.AddWithValue("TYPE", HitType.FP.GetHashCode)
             sqlcommand.Parameters.AddWithValue("DATE", FPObserved(fppath))
             sqlcommand.Parameters.AddWithValue("PATH", fppath)
-            sqlcommand.Parameters.AddWithValue("GLOB", "")
+            sqlcommand.Parameters.AddWithValue("GLOB", path2glob(fppath))
             sqlcommand.Parameters.AddWithValue("HASH", FPSHA1(fppath))
             sqlcommand.ExecuteNonQuery()
         Next
@@ -648,7 +648,7 @@ Public Class FPEditor
             sqlcommand.Parameters.AddWithValue("TYPE", HitType.mustkeep.GetHashCode)
             sqlcommand.Parameters.AddWithValue("DATE", MKObserved(mkpath))
             sqlcommand.Parameters.AddWithValue("PATH", mkpath)
-            sqlcommand.Parameters.AddWithValue("GLOB", "")
+            sqlcommand.Parameters.AddWithValue("GLOB", path2glob(mkpath))
             sqlcommand.Parameters.AddWithValue("HASH", MKSHA1(mkpath))
             sqlcommand.ExecuteNonQuery()
         Next
@@ -1116,6 +1116,8 @@ Public Class FPEditor
                 TempConn = New SQLiteConnection("Data Source=" & sourcefilename)
                 TempConn.SetPassword(GenerateDBPassword(dbfilename))
                 TempConn.Open()
+                ' The key is checked only when the file is first read, so a wrong key fails here.
+                Call New SQLiteCommand("SELECT count(*) FROM sqlite_master", TempConn).ExecuteScalar()
             Catch ex As Exception
                 MsgBox("Unable to open database.")
                 Return

@@ -265,7 +265,14 @@ Partial Module FileTypeScanners
     Sub loadOLEDbProvider()
         'checks if variable foundOLEDbProvider is EMPTY. if so, searches for it 
 
-        If String.IsNullOrEmpty(foundOLEDbProvider) Then foundOLEDbProvider = getOLEDbProvider()
+        If String.IsNullOrEmpty(foundOLEDbProvider) Then
+            ' Without an OLE DB enumerator (no Windows OLE DB) no provider is found.
+            Try
+                foundOLEDbProvider = getOLEDbProvider()
+            Catch ex As Exception
+                sDebugPrint("loadOLEDbProvider -> no OLE DB provider list: " & ex.Message)
+            End Try
+        End If
 
     End Sub
 

@@ -314,6 +314,8 @@ Partial Public Class Form1
         Dim statefile As String = ""
         Dim statedir As String = ""
         Dim apppath As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Spider"
+        ' After Load Scan StateFileName still names the scan closed before it; cnn names the one open.
+        SQL.GetStateInUse()
         statefile = Path.GetFileName(StateFileName)
         statedir = Path.GetFullPath(StateFileName)
         sDebugPrint("Save Scan As -> Grabbing file paths -> apppath = " & apppath)

@@ -378,7 +378,7 @@ endloop:
     ''' </summary>
     Public Sub processIncrementals(ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs)
         Try
-            Thread.CurrentThread.Priority = glob_ThreadPriority
+            Thread.CurrentThread.Priority = CType([Enum].Parse(GetType(ThreadPriority), glob_ThreadPriority.ToString), ThreadPriority)
         Catch
 
         End Try
@@ -448,7 +448,7 @@ endloop:
 
 
         Try
-            Thread.CurrentThread.Priority = glob_ThreadPriority
+            Thread.CurrentThread.Priority = CType([Enum].Parse(GetType(ThreadPriority), glob_ThreadPriority.ToString), ThreadPriority)
         Catch ex As Exception
             sDebugPrint("runSpider -> Exception in setting thread priority: " & ex.ToString)
         End Try
@@ -556,17 +556,6 @@ endloop:
                 ReportSourceFiles.Add(SQL.GetStateInUse)
 
                 ReportOutputFile = MyArgs.GetLogPath
-
-                ' The connection is closed before the report is generated. A failure to close is
-                ' only logged, and the report is still attempted.
-                Try
-                    cnn.Close()
-                Catch ex As Exception
-                    Debug.Print("runSpider -> WriteToLog -> Unable to close db cnn:" & ex.ToString)
-                    If MyArgs(ArgOpts.debug) Then
-                        WLogDebug("runSpider -> WriteToLog -> Unable to close db cnn:" & ex.ToString)
-                    End If
-                End Try
 
                 sDebugPrint("runSpider outputting report to: " & ReportOutputFile)
                 GenerateScanReport()

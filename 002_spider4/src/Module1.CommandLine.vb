@@ -2,12 +2,14 @@ Partial Public Module Module1
 
     ' Command-line switches. Names ignore case. A value follows its switch as the next argument
     ' (quoted when it holds spaces, as Scheduler writes them) or joined to it: /C:"D:\my.xml".
-    '   /run                  start a scan as soon as the main window is shown, without dialogs
+    '   /run                  start a scan as soon as the main window is shown (a /DB: scan is
+    '                         rescanned without asking how)
     '   /rununattended        as /run, with no prompts at all; writes the report (/L:) and exits
     '   /C: "<xml>"           settings file to use instead of current.xml (saved back to it)
     '   /I: "<xml>"           settings file imported over current.xml for this session
     '   /E: "<keyfile>"       key file that encrypts the scan database (and reopens it)
-    '   /D: "<keyfile>"       key file that decrypts an existing scan database
+    '   /D: "<keyfile>"       key file that decrypts an existing scan database (also the key
+    '                         of new ones when no /E: is given)
     '   /unencrypted          scan database without any key
     '   /S: "<folder>"        folder to scan
     '   /F: "<file>"          scan this one file
@@ -34,7 +36,7 @@ Partial Public Module Module1
         While i < args.Length
             arg = args(i)
             i += 1
-            If Not (arg.StartsWith("/") Or arg.StartsWith("-")) Then
+            If Not arg.StartsWith("/") Then
                 sDebugPrint("ParseCommandLine -> ignoring argument: " & arg)
                 Continue While
             End If
@@ -77,8 +79,8 @@ Partial Public Module Module1
                     MyArgs.SetArgOpt(ArgOpts.CLA)
                 Case "d"
                     MyArgs.SetDecryptPath(value)
-                    If String.IsNullOrEmpty(entropy_file) Then entropy_file = value
-                    SpiderCLAEntropy = True
+                    ' The key lookup reads the command-line key file from the password path.
+                    If CStr(MyArgs.GetPassPass) = String.Empty Then MyArgs.SetPasswordPath(value)
                     MyArgs.SetArgOpt(ArgOpts.CLA)
                 Case "unencrypted"
                     overrideNoPW = True
@@ -142,7 +144,7 @@ Partial Public Module Module1
             SpiderScanOneFile = True
             SpiderRunMode = RunMode.Disk
         End If
-        If MyArgs.GetPassPass <> String.Empty Then
+        If SpiderCLAEntropy Then
             EncryptScans = EncryptScanBy.customKeyfile
             DecryptScans = EncryptScanBy.customKeyfile
         End If

@@ -161,6 +161,8 @@ Partial Public Class Preferences
         KeepExts = hold_KeepExts
         SkipExts = hold_SkipExts
         SkipPaths = hold_SkipPaths
+        ' Skip paths are matched by their globs, which are otherwise built only when settings are read.
+        PathUtil.paths2globs(SkipPaths, SkipPaths2Globs)
 
         'SET VALIDATOR SSN AREA NUMBER RANGES
         SSNAreaHi = hold_SSNAreaHi

@@ -300,10 +300,9 @@ Partial Public Class Preferences
         If rc = Windows.Forms.DialogResult.Abort Or rc = Windows.Forms.DialogResult.Cancel Or rc = Windows.Forms.DialogResult.No Then
             Return
         End If
-        ' This sets the separate keyfile path for the FPdb option and leaves defaultKeyFilePath
-        ' untouched.
-        defaultFPdbKeyFilePath = oFD.FileName
-        txt_FPdb_AnotherKeyFilePath.Text = defaultFPdbKeyFilePath
+        ' Only the box is set: Save compares it with defaultFPdbKeyFilePath to decide whether the
+        ' Global Ignore database is re-keyed, and grab_interface then stores it.
+        txt_FPdb_AnotherKeyFilePath.Text = oFD.FileName
     End Sub
 
 #End Region
@@ -757,7 +756,8 @@ Partial Public Class Preferences
         'here's where the lvi_sysPat.PatternName can be compared with LegacySSN
         'if it's true, then we set the button options enabled probably in this same step.
 
-        If (lvi_sysPat.patternShortCode = "SYSPAT_SSN_LEGACY" Or lvi_sysPat.patternShortCode = "SYSPAT_SSN") Then
+        ' A built-in pattern carries its short code in patternName.
+        If (lvi_sysPat.patternName = "SYSPAT_SSN_LEGACY" Or lvi_sysPat.patternName = "SYSPAT_SSN") Then
             'add scan button UI.
             cmd_Unified_ValidatorOptions.Visible = True
             cmd_Unified_ValidatorOptions.Enabled = True

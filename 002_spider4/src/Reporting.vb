@@ -396,6 +396,7 @@ Module Reporting
             DiscreetBox("Error writing report. Export incomplete.", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
             Exit Sub
         End Try
+        If areWeNinja() Then Exit Sub
         Dim caption As String = "Report successfully generated!"
         Dim title As String = "Report Generated"
         Dim btn1t As String = "Open Report"

@@ -17,7 +17,7 @@ Module [SQL]
     ''' This holds the key from the last askUserEncryptionKey call. reconnectstate's first attempt
     ''' reuses it without asking.
     ''' </summary>
-    Private entropy As String = String.Empty
+    Friend entropy As String = String.Empty
 
     ''' <summary>
     ''' This closes the current scan database and wipes and deletes it with the DoD_7Pass method,
@@ -209,6 +209,8 @@ Module [SQL]
                 If Not overrideNoPW Then tmpcnn.SetPassword(entropy)
                 sDebugPrint("Save Scan As -> Re-establish connection to new database -> about to cnn.Open")
                 tmpcnn.Open()
+                ' The key is checked only when the file is first read, so a wrong key fails here.
+                Call New SQLiteCommand("SELECT count(*) FROM sqlite_master", tmpcnn).ExecuteScalar()
                 Return tmpcnn
 
             Catch excSQLite As SQLiteException
@@ -284,6 +286,8 @@ Module [SQL]
                 tmpcnn.SetPassword(entropy)
                 Debug.WriteLine("about cnn.Open")
                 tmpcnn.Open()
+                ' The key is checked only when the file is first read, so a wrong key fails here.
+                Call New SQLiteCommand("SELECT count(*) FROM sqlite_master", tmpcnn).ExecuteScalar()
                 Debug.WriteLine("HERE openstate: " & tmpcnn.ToString)
                 Return tmpcnn
 
@@ -369,19 +373,21 @@ Module [SQL]
         If EncryptFPdb = EncryptScanBy.BLAH Then
             entropy_path = Nothing
         ElseIf EncryptFPdb = EncryptScanBy.customKeyfile Then
-            If Not System.IO.File.Exists(entropy_file) Then
+            ' Preferences and the configuration keep the custom Global Ignore keyfile in
+            ' defaultFPdbKeyFilePath; the default keyfile is defaultKeyFilePath.
+            If Not System.IO.File.Exists(defaultFPdbKeyFilePath) Then
                 DiscreetBox("Unable to find custom keyfile to open Global Ignore database. Global Ignore database will not be utilized for this operation.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Default Keyfile not found.")
                 Return Nothing
             Else
-                entropy_path = entropy_file
+                entropy_path = defaultFPdbKeyFilePath
             End If
 
         ElseIf EncryptFPdb = EncryptScanBy.defaultKeyfile Then
-            If Not System.IO.File.Exists(defaultFPdbKeyFilePath) Then
+            If Not System.IO.File.Exists(defaultKeyFilePath) Then
                 DiscreetBox("Unable to find default keyfile to open Global Ignore database. Global Ignore database will not be utilized for this operation.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Default Keyfile not found.")
                 Return Nothing
             Else
-                entropy_path = defaultFPdbKeyFilePath
+                entropy_path = defaultKeyFilePath
             End If
         Else
             entropy_path = Nothing
@@ -441,8 +447,11 @@ Module [SQL]
         Debug.WriteLine("Entropy: " & If(String.IsNullOrEmpty(entropy), "(none)", "(set)"))
         Debug.Print("path = " & path & " || passpath = " & passpath)
         ' Page size only takes effect when a database is first created, so it is set on this new
-        ' file's connection string.
-        Dim connectString As String = "Data Source=" & path & "; Page Size=" & special_PageSize & ";"
+        ' file's connection string. SQLCipher keeps an encrypted file in its own cipher page size,
+        ' and one created with another page size cannot be read once closed, so only an
+        ' unencrypted file gets it.
+        Dim connectString As String = "Data Source=" & path & ";"
+        If String.IsNullOrEmpty(entropy) Then connectString = connectString & " Page Size=" & special_PageSize & ";"
         ' Synchronous=Off speeds up writes but gives up durability if the process or machine stops
         ' mid-write.
         If special_PragmaSycOff Then connectString = connectString & " Synchronous=Off;"

@@ -52,7 +52,7 @@ Public Class Scheduler
 
 
         'taskname
-        Dim taskname As String = "/tn " & txt_Description.Text
+        Dim taskname As String = "/tn " & Chr(34) & txt_Description.Text & Chr(34)
         '/sc switch
         Dim sc_sw As String = "/SC ONCE"
         'sd switch
@@ -111,7 +111,7 @@ Public Class Scheduler
                 et_sw = ""
             End If
         Else
-            sc_sw = ""
+            sc_sw = "/SC ONCE "
         End If
 
         'Create /r switch - Settings options
@@ -203,7 +203,11 @@ Public Class Scheduler
         End If
 
         '"Where to Store Results" option
-        If rad_ScanResults_StoreFolder.Checked Then
+        ' An incremental scan keeps its results in the scan database it rescans, which must be
+        ' neither copied nor wiped, so grp_ScanResults (disabled for it) is not read.
+        If rad_ScanInfo_Incremental.Checked Then
+            copyScanDB_sw = ""
+        ElseIf rad_ScanResults_StoreFolder.Checked Then
             If String.IsNullOrEmpty(txt_ScanResults_StoreFolder_Path.Text) Then
                 MsgBox("Please specify the location where the Scan Database will be saved.", MsgBoxStyle.Critical, "Scan DB Location Not Specified")
                 Exit Sub
@@ -236,6 +240,43 @@ Public Class Scheduler
 
         '"What kind of scan" option
         Dim SchIncrementalSw As String = ""
+        If rad_ScanInfo_Incremental.Checked Then
+            Dim incrementalFile As String = txt_ScanInfo_IncrementalFile.Text
+            If Not System.IO.File.Exists(incrementalFile) Then
+                MsgBox("Please specify an existing scan database for the incremental scan.", MsgBoxStyle.Critical, "Incremental Scan File Not Found")
+                Exit Sub
+            End If
+            SchIncrementalSw = "/incremental /DB: " & Chr(34) & incrementalFile & Chr(34) & _
+                " /incChanged" & IIf(CheckBox1.Checked, "+", "-") & _
+                " /incNew" & IIf(CheckBox2.Checked, "+", "-") & _
+                " /incDeleted" & IIf(CheckBox3.Checked, "+", "-") & " "
+        End If
+
+        ' The task runs the program itself with the switches above. schtasks takes that command as
+        ' one /TR value, so its own quotes are escaped as \".
+        Dim tr_cmd As String = Chr(34) & r_filepath & Chr(34) & " " & r_action & r_sw & e_sw & copyScanDB_sw & SchIncrementalSw
+        Dim tr_sw As String = "/TR " & Chr(34) & tr_cmd.Trim.Replace(Chr(34), "\" & Chr(34)) & Chr(34)
+        schTaskCMDline = schTaskCMDline & taskname & " " & sc_sw & " " & sd_sw & st_sw & ed_sw & et_sw & ri_sw & tr_sw
+
+        ' schTaskCMDline is the whole command line; its first word names the program.
+        Dim schTaskInfo As New ProcessStartInfo("schtasks.exe", schTaskCMDline.Substring(schTaskCMDline.IndexOf(" ") + 1))
+        schTaskInfo.UseShellExecute = False
+        schTaskInfo.CreateNoWindow = True
+        Dim schTaskExitCode As Integer
+        Try
+            Dim schTaskProc As Process = Process.Start(schTaskInfo)
+            schTaskProc.WaitForExit()
+            schTaskExitCode = schTaskProc.ExitCode
+        Catch ex As System.ComponentModel.Win32Exception
+            MsgBox("Unable to run the Windows Task Scheduler (schtasks.exe): " & ex.Message, MsgBoxStyle.Critical, "Task Not Scheduled")
+            Exit Sub
+        End Try
+        If schTaskExitCode <> 0 Then
+            MsgBox("The Windows Task Scheduler did not accept the task (schtasks exit code " & schTaskExitCode & ").", MsgBoxStyle.Critical, "Task Not Scheduled")
+            Exit Sub
+        End If
+        MsgBox("The scan has been scheduled.", MsgBoxStyle.Information, "Task Scheduled")
+        Me.Close()
     End Sub
 
     Private Sub rad_Keyfiles_Custom_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rad_Keyfiles_Custom.CheckedChanged
@@ -257,8 +298,8 @@ Public Class Scheduler
     Private Sub rad_ScanInfo_Incremental_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rad_ScanInfo_Incremental.CheckedChanged
         If rad_ScanInfo_Incremental.Checked = True Then
             panel_ScanInfo_IncrementalFile.Enabled = True
-            ' Disabling the group does not clear its radio choice, and the click handler reads
-            ' that choice whatever Enabled is.
+            ' Disabling the group does not clear its radio choice; the click handler does not
+            ' read that choice for an incremental scan.
             grp_ScanResults.Enabled = False
         Else
             panel_ScanInfo_IncrementalFile.Enabled = False
