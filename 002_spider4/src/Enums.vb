@@ -99,12 +99,13 @@ Partial Public Module Module1
         Completed
     End Enum
 
-    Public Enum SQLMatchType
+    ' GetFileList builds its operator from these bits; none (all files) is ">=".
+    <Flags()> Public Enum SQLMatchType
         cleared = 0
-        none = 1
-        GT = 2
-        LT = 3
+        GT = 1
+        LT = 2
         EQ = 4
+        none = GT Or EQ
     End Enum
 
     <Flags()> Public Enum MatchType
