@@ -108,7 +108,8 @@ Public Class GenerateKeyFileDialog
         Dim flag As Integer = 0
 
         sfd.AddExtension = False  '(make sure to include extension in file name below).
-        sfd.CheckFileExists = True
+        ' The keyfile is new, so the name chosen need not exist yet.
+        sfd.CheckFileExists = False
         sfd.CheckPathExists = True
 
         sfd.InitialDirectory = SQL.GenerateStatePathName()

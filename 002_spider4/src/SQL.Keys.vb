@@ -20,6 +20,9 @@ Partial Module [SQL]
             what = "decrypt the scan " & path
         End If
         Dim cmdKeyFile As String = CStr(MyArgs.GetPassPass)
+        ' "Other Keyfile..." chosen in the prompt means a keyfile other than the one in use, so the
+        ' command-line keyfile is then not taken without asking.
+        Dim chosen As Boolean = False
 
         If eBy = EncryptScanBy.askEachTime Then
             If areWeNinja() Then
@@ -36,6 +39,7 @@ Partial Module [SQL]
                         eBy = EncryptScanBy.defaultKeyfile
                     Case DialogResult.Abort
                         eBy = EncryptScanBy.customKeyfile
+                        chosen = True
                     Case DialogResult.Retry
                         eBy = EncryptScanBy.password
                     Case Else
@@ -56,7 +60,7 @@ Partial Module [SQL]
 
             Case EncryptScanBy.customKeyfile
                 Dim keyFile As String = String.Empty
-                If Not String.IsNullOrEmpty(cmdKeyFile) AndAlso File.Exists(cmdKeyFile) Then
+                If Not chosen AndAlso Not String.IsNullOrEmpty(cmdKeyFile) AndAlso File.Exists(cmdKeyFile) Then
                     keyFile = cmdKeyFile
                 ElseIf Not areWeNinja() Then
                     Dim keyDialog As New OpenFileDialog

@@ -1,0 +1,203 @@
+Imports System.Data.SQLite
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports spider4
+
+' Scan databases and the Global Ignore list: encrypted scans saved, reopened, re-keyed and
+' closed, comments, key files, and the Global Ignore list the next scan consults.
+<Collection("spider4")>
+Public Class ScanDatabaseTests
+    Implements IDisposable
+
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "spider4scandb_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly keyA As String = Path.Combine(dir, "a.key")
+    Private ReadOnly keyB As String = Path.Combine(dir, "b.key")
+
+    ' Factory settings in silent mode: no prompts; the scan key comes from the key file given as
+    ' with /E:.
+    Public Sub New()
+        Module1.factory_config()
+        Directory.CreateDirectory(dir)
+        Assert.True(SQL.GenerateEntropyFile(keyA))
+        Assert.True(SQL.GenerateEntropyFile(keyB))
+        Module1.MyArgs = New Module1.CommandLineOpts
+        Module1.MyArgs.SetPasswordPath(keyA)
+        Module1.SpiderRunOptions = Module1.RunOptions.Silent
+        Module1.EncryptScans = Module1.EncryptScanBy.customKeyfile
+        Module1.DecryptScans = Module1.EncryptScanBy.customKeyfile
+        Module1.overrideNoPW = False
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each c As SQLiteConnection In {Module1.cnn, Module1.cnnFP}
+            If c IsNot Nothing Then c.Close()
+        Next
+        Module1.cnn = Nothing
+        Module1.cnnFP = Nothing
+        Module1.MyArgs = New Module1.CommandLineOpts
+        Module1.SpiderCopyScanDB = False
+        Module1.loadedStateFile = False
+        Module1.factory_config()
+        Try
+            Directory.Delete(dir, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Function NewScan(name As String) As String
+        Dim p As String = Path.Combine(dir, name)
+        Assert.NotNull(SQL.createstate(p, Nothing))
+        Return p
+    End Function
+
+    Private Shared Function CountFiles(c As SQLiteConnection) As Long
+        Return CLng(New SQLiteCommand("SELECT count(*) FROM files", c).ExecuteScalar())
+    End Function
+
+    Private Shared Sub Invoke(target As Object, method As String)
+        target.GetType.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ' Save As: copy, close, wipe the working file, reconnect with the key in use.
+    Private Shared Function SaveAs(src As String, dest As String) As SQLiteConnection
+        File.Copy(src, dest)
+        Module1.cnn.Close()
+        Module2.wipe(src, Module2.WipeTarget.File, Module2.WipeMethod.DoD_7Pass, Module2.WipeWhenDone.Delete, True)
+        Return SQL.reconnectstate(dest)
+    End Function
+
+    <Fact>
+    Public Sub ScanSavedAsWithAKeyFileIsEncryptedAndReopensOnlyWithThatKeyFile()
+        Dim src As String = NewScan("work.ss3")
+        Dim dest As String = Path.Combine(dir, "saved.ss3")
+        Dim saved As SQLiteConnection = SaveAs(src, dest)
+        Assert.NotNull(saved)
+        Assert.Equal(0L, CountFiles(saved))
+        saved.Close()
+        Assert.False(File.Exists(src))
+        Assert.NotEqual("SQLite format 3", Text.Encoding.ASCII.GetString(File.ReadAllBytes(dest), 0, 15))
+
+        Dim reopened As SQLiteConnection = SQL.openstate(dest, Nothing)
+        Assert.NotNull(reopened)
+        reopened.Close()
+        Module1.MyArgs.SetPasswordPath(keyB)
+        Assert.Null(SQL.openstate(dest, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub LoadScanFillsTheResultsAndAWrongKeyLoadsNothing()
+        Dim p As String = NewScan("load.ss3")
+        SQL.SetConfig(Module1.cnn)
+        Dim hitFile As String = Path.Combine(dir, "hit.txt")
+        SQL.SetFileHit(hitFile, "219-45-6789", Module1.HitType.cleared, Module1.MatchType.SSN, "SSN")
+        Module1.cnn.Close()
+
+        Using main As New Form1
+            main.PrevScan(p)
+            Assert.NotNull(Module1.cnn)
+            Assert.Equal(1, main.resultsview.GetNodeCount(False))
+            Module1.cnn.Close()
+
+            Module1.MyArgs.SetPasswordPath(keyB)
+            main.PrevScan(p)
+            Assert.Null(Module1.cnn)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChangedPasswordOpensTheScanAndTheOldKeyFileNoLonger()
+        Dim src As String = NewScan("rekey.ss3")
+        Using form As New ChangePassword
+            form.radio_Password.Checked = True
+            form.txt_NewPassword.Text = "s3cret pass"
+            form.txt_ConfirmPassword.Text = "s3cret pass"
+            Invoke(form, "OK_Button_Click")
+        End Using
+        ' Save As after the change reconnects with the new key.
+        Dim dest As String = Path.Combine(dir, "rekeyed.ss3")
+        Dim saved As SQLiteConnection = SaveAs(src, dest)
+        Assert.NotNull(saved)
+        saved.Close()
+
+        Dim withPassword As SQLiteConnection = SQL.openstate(dest, Nothing, "s3cret pass")
+        Assert.NotNull(withPassword)
+        withPassword.Close()
+        Assert.Null(SQL.openstate(dest, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub CommentIsStoredInTheScan()
+        NewScan("comment.ss3")
+        SQL.SetComment("checked by audit")
+        Assert.Contains(": checked by audit", SQL.GetComments(Module1.cnn))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingCopiesTheScanToTheCopyFolderAndWipesTheWorkingFile()
+        Dim src As String = NewScan("close.ss3")
+        Dim copyDir As String = Path.Combine(dir, "copies")
+        Directory.CreateDirectory(copyDir)
+        Module1.SpiderCopyScanDB = True
+        Module1.SpiderCopyScanDBFolder = copyDir
+        Module1.loadedStateFile = False
+        Module1.SpiderAlwaysWipeTempSS3 = False
+
+        Module1.closingState()
+
+        Assert.Null(Module1.cnn)
+        Assert.False(File.Exists(src))
+        Dim copy As SQLiteConnection = SQL.openstate(Path.Combine(copyDir, "close.ss3"), Nothing)
+        Assert.NotNull(copy)
+        copy.Close()
+    End Sub
+
+    <Fact>
+    Public Sub GeneratedKeyFilesAreRandomAndGiveDifferentKeys()
+        Assert.Equal(2048L, New FileInfo(keyA).Length)
+        Dim a As String = SQL.GenerateDBPassword(keyA)
+        Assert.Matches("^[0-9A-F]{40}$", a)
+        Assert.NotEqual(a, SQL.GenerateDBPassword(keyB))
+        Assert.Null(SQL.GenerateDBPassword(""))
+        Assert.Equal("", SQL.GenerateDBPassword(Path.Combine(dir, "missing.key")))
+    End Sub
+
+    <Fact>
+    Public Sub FileOnTheGlobalIgnoreListIsSkippedByTheNextScan()
+        Dim ignored As String = Path.Combine(dir, "ignored.txt")
+        Dim other As String = Path.Combine(dir, "other.txt")
+        File.WriteAllText(ignored, "SSN 219-45-6789")
+        File.WriteAllText(other, "SSN 219-45-6789")
+        NewScan("fp.ss3")
+        Module1.GlobalIgnoreCompareBy = Module1.WhiteListCompare.PathOnly
+        ' The Global Ignore database uses the custom keyfile chosen in Preferences.
+        Module1.EncryptFPdb = Module1.EncryptScanBy.customKeyfile
+        Module1.defaultFPdbKeyFilePath = keyB
+        Dim fpdb As String = Path.Combine(dir, "ignore.ssfp")
+        Module1.cnnFP = SQL.createFPhandle(fpdb)
+        Assert.NotNull(Module1.cnnFP)
+
+        ' Manual Add: a blank hash is taken from the file.
+        Dim hash As String
+        Using add As New FPAddPath("")
+            add.FPPath.Text = ignored
+            Invoke(add, "OK_Button_Click")
+            hash = add.FPHash.Text
+        End Using
+        Assert.Equal(LogHandler.FileSHA1(ignored), hash)
+        ' What the editor's Save writes for each listed path.
+        Assert.True(SQL.AddGlobalFP(ignored, PathUtil.path2glob(ignored), hash))
+
+        Assert.False(Module1.IsAcceptableFile(ignored, Nothing))
+        Assert.True(Module1.IsAcceptableFile(other, Nothing))
+
+        ' The editor reads the list back with the same keyfile.
+        Using editor As New FPEditor
+            editor.Show()
+            Assert.Equal(ignored.ToLower, editor.FPTreeView.Nodes(0).Text)
+            editor.Hide()
+        End Using
+        ' Another keyfile reads no list from it.
+        Module1.defaultFPdbKeyFilePath = keyA
+        Assert.Equal(0, SQL.GetFPCount(SQL.createFPhandle(fpdb)))
+    End Sub
+End Class
