@@ -425,7 +425,7 @@ Partial Public Class DetailViewForm
         Dim cue As String = ""
         Dim context As String = ""
         System.Diagnostics.Debug.Print("at Huh check")
-        foundType = SQL.Huh(filepath, location, cue, context)
+        Dim huhText As String = SQL.Huh(filepath, location, cue, context)
         System.Diagnostics.Debug.Print("after Huh check")
         Dim matchstring As String = ""
         System.Diagnostics.Debug.WriteLine("Cue: " + cue)
@@ -446,6 +446,7 @@ Partial Public Class DetailViewForm
             Case Else
                 matchstring = "Custom match defined by your network administrator"
         End Select
+        If huhText <> String.Empty Then matchstring = huhText
 
         If cue <> String.Empty Then
             matchstring += vbCrLf

@@ -3,7 +3,9 @@ Partial Public Class DetailViewForm
 
     ''' <summary>
     ''' Shows the keyboard shortcuts in the three footer labels and sets up the fonts the
-    ''' select-all/none labels switch between while pressed.
+    ''' select-all/none labels switch between while pressed. Where the file list reports its
+    ''' selection only once the window exists (Mono), the constructor found none and loaded no hits,
+    ''' so the first page is loaded here.
     ''' </summary>
     Private Sub DetailViewForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         lbl_Column1.Text = kbshortcutsCol1
@@ -12,6 +14,10 @@ Partial Public Class DetailViewForm
 
         myFontNormal = label_SelectAll.Font
         myFontBold = New Font(myFontNormal, FontStyle.Bold)
+
+        If ListView1.Items.Count = 0 And listView_FileList.SelectedItems.Count > 0 Then
+            loadFileResults(0, SQLMatchType.GT)
+        End If
     End Sub
 
 End Class

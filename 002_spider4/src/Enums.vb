@@ -4,16 +4,17 @@
 
 Partial Public Module Module1
 
+    ' The list view's tabs read files.ftype as FP 32768, redactall 64, shredded 16, moved 8.
     <Flags()> Public Enum HitType
         cleared = 0
-        FP = 1
-        redacted = 2
-        redactall = 4
-        mustkeep = 8
-        moved = 16
-        shredded = 32
-        deleted = 64
-        recycled = 128
+        redacted = 1
+        mustkeep = 2
+        deleted = 4
+        moved = 8
+        shredded = 16
+        recycled = 32
+        redactall = 64
+        FP = 32768
     End Enum
 
     ' The default mask CType(1273, LogMask) (bits 0, 3-7 and 10) gives path, the three time

@@ -244,8 +244,11 @@ Public Class ExportReport
     End Sub
 
     Private Sub dest_file_select_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dest_file_select.TextChanged
-        ' This only enables Next and never disables it.
-        If IsValidFileNameOrPath(dest_file_select.Text) Then ReportWizard.NextButtonEnabled = True
+        ' This only enables Next and never disables it. A typed path is the report file too.
+        If IsValidFileNameOrPath(dest_file_select.Text) Then
+            ReportOutputFile = dest_file_select.Text
+            ReportWizard.NextButtonEnabled = True
+        End If
     End Sub
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
@@ -275,7 +278,8 @@ Public Class ExportReport
 
                 reportSourceFilesNew = New ArrayList
                 filesInvalid = New ArrayList
-                fileArray = source_file_select.Text.Split("|"c)
+                ' arrayToStringList joins with "| ", so each entry is trimmed.
+                fileArray = Array.ConvertAll(source_file_select.Text.Split("|"c), Function(f) f.Trim())
 
                 ' Well-formed paths that do not exist go to filesInvalid. Paths that fail the
                 ' well-formed check go to reportSourceFilesNew.
@@ -327,12 +331,13 @@ Public Class ExportReport
                     source_file_select.BackColor = System.Drawing.SystemColors.Window
                     lbl_InvalidSourceFiles.Visible = False
                     lbl_InvalidSourceFiles.Text = String.Empty
-                    ' The list is joined with the same "|" separator used for the text. Entries
-                    ' are appended only when the text differs from that join, as when the user
-                    ' typed it by hand.
+                    ' The list is joined with the same "|" separator used for the text. It is
+                    ' replaced by the entries only when the text differs from that join, as when
+                    ' the user typed it by hand.
                     initList = arrayToStringList(ReportSourceFiles, "|"c)
 
                     If initList.Trim() <> source_file_select.Text.Trim() Then
+                        ReportSourceFiles.Clear()
                         ReportSourceFiles.AddRange(fileArray)
                     End If
                     ReportWizard.NextButtonEnabled = True
@@ -353,6 +358,8 @@ Public Class ExportReport
                         source_file_select.BackColor = System.Drawing.SystemColors.Window
                         lbl_InvalidSourceFiles.Text = String.Empty
                         lbl_InvalidSourceFiles.Visible = False
+                        ReportSourceFiles.Clear()
+                        ReportSourceFiles.Add(source_file_select.Text)
                         ReportWizard.NextButtonEnabled = True
                     End If
 

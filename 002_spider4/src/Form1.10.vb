@@ -723,7 +723,7 @@ Partial Public Class Form1
                 Dim thisFileID As String = filesList(a)
                 If bit Then
                     'Mark as undoed
-                    Call AddResults(SSPF(thisFileID), SSPF("stubChild"), resultsview)
+                    Call AddResults(SSPF(thisFileID), SSPF("stubChild"), Nothing)
                 End If
             Next
 

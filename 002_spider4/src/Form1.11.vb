@@ -147,7 +147,7 @@ Partial Public Class Form1
                     Me.UndoLastFalsePositiveToolStripMenuItem.Enabled = True  ' turn on undo falsepositive toolstrip
 
                     ' remove the tree node, update the counts, update the viewpanels
-                    resultsview.Nodes.Remove(MovedTreeNode)
+                    MovedTreeNode.Remove()
                     updateCounterText()
                     ViewPanelFill()
                 End If

@@ -138,7 +138,7 @@ Partial Public Class Form1
 
                 ' The restored path goes back into the results tree through AddResults, with
                 ' "stubChild" as its child argument.
-                AddResults(SSPF(lastNode), SSPF("stubChild"), resultsview)
+                AddResults(SSPF(lastNode), SSPF("stubChild"), Nothing)
                 ViewPanelFill()
 
                 ' ViewPanelFill may change the false positive list, so both buttons are re-enabled

@@ -393,7 +393,7 @@ Partial Public Class Form1
             Exit Sub
         End If
         Try
-            My.Computer.FileSystem.DeleteFile(path, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(path, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Catch ex As Exception
             sDebugPrint("recyclemenuitem_Click -> " & path & " -> " & ex.ToString)
             MsgBox("Unable to move " & path & " to the Recycle Bin." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)

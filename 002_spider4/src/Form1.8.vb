@@ -126,7 +126,7 @@ Partial Public Class Form1
             ' still written.
             Try
                 sDebugPrint("Redact Item -> Removing node: " & node.Text & "/" & node.Name)
-                resultsview.Nodes.Remove(node)
+                node.Remove()
                 resultsview.Refresh()
             Catch removeit As Exception
                 Debug.Print("Redact Item -> Removing node -> Exception: " & removeit.ToString)
@@ -140,7 +140,7 @@ Partial Public Class Form1
             ' redactall and its file node is dropped from the tree.
             If GetHitsFromFile(cnn, filepath, True).Count < 1 Then
                 SetFileDisposalState(filepath, HitType.redactall)
-                resultsview.Nodes.Remove(fileNode)
+                fileNode.Remove()
                 ViewPanelFill()
             End If
 
@@ -227,7 +227,7 @@ Partial Public Class Form1
         ' The file is marked redactall in the database before its node is removed and the counters
         ' are recomputed.
         SetFileDisposalState(node.Name.Substring(5), HitType.redactall)
-        resultsview.Nodes.Remove(node)
+        node.Remove()
         updateCounterText()
         ViewPanelFill()
 

@@ -101,6 +101,9 @@ Partial Public Module Module1
         sDebugPrint("+: " & maxSyslogPings.ToString)
         sDebugPrint("+: " & onSyslogSignalFail.GetHashCode.ToString)
         sDebugPrint("+: " & SpiderShowOLEDBWarning.ToString)
+        sDebugPrint("+: " & SpiderUsePlugins.ToString)
+        sDebugPrint("+: " & SpiderDriveMatchType.GetHashCode.ToString)
+        sDebugPrint("+: " & defaultFPdbKeyFilePath)
 
 
     End Sub
@@ -195,6 +198,9 @@ Partial Public Module Module1
         configstate.Append(maxSyslogPings.ToString)
         configstate.Append(onSyslogSignalFail.GetHashCode.ToString)
         configstate.Append(SpiderShowOLEDBWarning.ToString)
+        configstate.Append(SpiderUsePlugins.ToString)
+        configstate.Append(SpiderDriveMatchType.GetHashCode.ToString)
+        configstate.Append(defaultFPdbKeyFilePath)
 
 
         Dim hashBytes As Byte()

@@ -234,8 +234,8 @@ Partial Public Class Preferences
             With nuLVI
                 .Name = systempattern.Value.LongName
                 .Text = systempattern.Value.LongName
-                ' don't care about the empty bloom filter at this point
-                .Tag = New searchPatternDesc(systempattern.Value, 0, 0, False, 0, False, False, Nothing, True, True)
+                ' don't care about the empty bloom filter at this point; a stub is unchecked, so disabled
+                .Tag = New searchPatternDesc(systempattern.Value, 0, 0, False, 0, False, False, Nothing, True, False)
                 .Checked = False
             End With
             listView_UnifiedPatternList.Items.Add(nuLVI)

@@ -245,7 +245,8 @@ Module Reporting
     ''' finally offers to open the report or its folder.
     ''' </summary>
     Public Sub GenerateScanReport()
-        Dim hdr As String = LogHandler.gen_header(SpiderLogAttributes)
+        ' craft_csv_entry writes no per-hit values, so their columns stay out of the header.
+        Dim hdr As String = LogHandler.gen_header(SpiderLogAttributes And Not (LogMask.hitString Or LogMask.hitLocation Or LogMask.hitContext Or LogMask.hitObserved))
         Dim host As String = System.Net.Dns.GetHostName.ToString
         Dim latestFiles As New ArrayList
         Dim hitfiles As New ArrayList
@@ -405,6 +406,8 @@ Module Reporting
         Dim btn4t As String = ""
         Dim btn5t As String = ""
         Dim startChecked As Boolean = False
+        ' Unattended and silent runs have nobody to answer the prompt below.
+        If areWeNinja() Then Exit Sub
         ' OK opens the report with its associated application, Cancel opens its folder, and any
         ' other result does nothing.
         Dim aName As System.Windows.Forms.DialogResult = CustomDialogHelper.CustomDialogBox(caption, title, btn1t, btn2t, btn3t, btn4t, btn5t, startChecked)
@@ -640,6 +643,7 @@ Module Reporting
         Dim btn4t As String = ""
         Dim btn5t As String = ""
         Dim startChecked As Boolean = False
+        If areWeNinja() Then Exit Sub
         Dim aName As System.Windows.Forms.DialogResult = CustomDialogHelper.CustomDialogBox(caption, title, btn1t, btn2t, btn3t, btn4t, btn5t, startChecked)
         Select Case aName
             Case Windows.Forms.DialogResult.OK

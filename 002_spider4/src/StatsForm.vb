@@ -46,7 +46,8 @@ Public Class StatsForm
 
                 key = reader.Item(0) 'rowid
                 path = reader.Item(1) 'path
-                time = reader.Item(2) 'scantime
+                ' A file the scan never reached has no scanlength (NULL), which reads as "".
+                time = reader.Item(2).ToString 'scantime
 
                 hit.Name = key
                 hit.Text = key
@@ -210,7 +211,8 @@ Public Class StatsForm
             End If
 
             Dim m_fileWriter As StreamWriter
-            m_fileWriter = New StreamWriter(File.OpenWrite(m_file))
+            ' Create empties a file chosen for overwriting; OpenWrite would leave its old tail.
+            m_fileWriter = New StreamWriter(File.Create(m_file))
 
             ' Summary rows use rowid 0 and "-, -, -" separators so the whole file keeps the same
             ' three-column layout.
@@ -245,7 +247,7 @@ Public Class StatsForm
 
                     key = reader.Item(0) 'rowid
                     path = reader.Item(1) 'path
-                    time = reader.Item(2) 'scantime
+                    time = reader.Item(2).ToString 'scantime
 
                     m_fileWriter.WriteLine(key & ", " & path & ", " & time)
 
