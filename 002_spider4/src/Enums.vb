@@ -193,11 +193,12 @@ Partial Public Module Module1
         RemediationMetrics = 8
     End Enum
 
+    ' The bits hide menus; FullMask, the full menus, hides none (grab_interface resets to it).
     <Flags()> Public Enum MenuVisibility
         cleared = 0
+        FullMask = 0
         NoSettings = 1
         NoLoadXML = 2
-        FullMask = NoSettings Or NoLoadXML
     End Enum
 
     Public Enum MIMEDispo

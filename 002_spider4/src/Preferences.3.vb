@@ -224,6 +224,8 @@ Partial Public Class Preferences
         '==================================================================
 
         Debug.Print("preferences -> reset interface 9.0: adding System Pattern STUBS to Unified Pattern List")
+        ' Import XML and Revert fill the list again, so the entries shown before go first.
+        listView_UnifiedPatternList.Items.Clear()
 
         ' System pattern stubs must go in before the stored patterns. The loop below finds a stub
         ' by its LongName text and replaces its Tag and checked state. Name and Text are both set
