@@ -1,0 +1,303 @@
+Imports ICSharpCode.SharpZipLib.Zip
+Imports System.Data.SQLite
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports spider4
+
+' The results window on a scan the test runs through the program's own worker: the tree, the
+' actions of the menus and toolbar on highlighted and checked files and hits, and the list view.
+' Every confirmation is answered as a user agreeing would; a folder chooser gets the target folder.
+<Collection("spider4")>
+Public Class ResultsActionsTests
+    Implements IDisposable
+
+    Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "spider4results_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly data As String = Path.Combine(root, "data")
+    Private ReadOnly target As String = Path.Combine(root, "target")
+    Private ReadOnly oldXdg As String = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
+    Private ReadOnly oldContext As SynchronizationContext = SynchronizationContext.Current
+    Private ReadOnly main As Form1
+    ' Title and text of each dialog answered, in order.
+    Private ReadOnly dialogs As New List(Of String)
+    Private ReadOnly answer As New System.Windows.Forms.Timer With {.Interval = 100}
+
+    Public Sub New()
+        Directory.CreateDirectory(data)
+        Directory.CreateDirectory(target)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(root, "home"))
+        File.WriteAllText(P("a.txt"), "Name: J. Doe" & vbLf & "SSN 457-55-5462" & vbLf & "Card 4532 0151 1283 0366" & vbLf)
+        File.WriteAllText(P("b.txt"), "Payroll SSN 412-77-3301 on file." & vbLf)
+        File.WriteAllText(P("c.txt"), "SSN 478-36-1209, 321-54-9876 and 536-90-4399." & vbLf)
+        Using z As New ZipOutputStream(File.Create(P("report.docx")))
+            z.PutNextEntry(New ZipEntry("word/document.xml"))
+            Using w As New StreamWriter(z)
+                w.Write("<?xml version=""1.0"" encoding=""UTF-8""?><w:document xmlns:w=""http://schemas.openxmlformats.org/wordprocessingml/2006/main""><w:body><w:p><w:r><w:t>Bob SSN 401-64-7722.</w:t></w:r></w:p></w:body></w:document>")
+            End Using
+        End Using
+        ' A Word 97-2003 file: the compound-file signature, then the text.
+        Dim doc As Byte() = New Byte(767) {}
+        Array.Copy(New Byte() {&HD0, &HCF, &H11, &HE0, &HA1, &HB1, &H1A, &HE1}, doc, 8)
+        Dim memo As Byte() = Text.Encoding.ASCII.GetBytes("Memo about SSN 287-65-4321 for review.")
+        Array.Copy(memo, 0, doc, 512, memo.Length)
+        File.WriteAllBytes(P("memo.doc"), doc)
+
+        Module1.factory_config()
+        Module1.MyArgs = New Module1.CommandLineOpts
+        Module1.SpiderShowOLEDBWarning = False
+        Module1.StartDir = data
+        Module1.SpiderRunMode = Module1.RunMode.Disk
+        Dim key As String = Path.Combine(root, "scan.key")
+        Assert.True(SQL.GenerateEntropyFile(key))
+        Module1.ParseCommandLine({"/E:", key, "/DB:", Path.Combine(root, "scan.ss3")})
+        Module1.applyCommandLineSettings()
+        Module1.cnnFP = SQL.createFPhandle(Path.Combine(root, "ignore.ssfp"))
+
+        ' The worker reports to the window through the window's own message loop.
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext)
+        main = New Form1
+        AddHandler answer.Tick, AddressOf AnswerDialogs
+        answer.Start()
+        Assert.Equal(1, main.startSpiderScan())
+        Dim until As Date = Now.AddSeconds(60)
+        Do While main.BackgroundWorker1.IsBusy And Now < until
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Application.DoEvents()
+        Assert.False(main.BackgroundWorker1.IsBusy, "the scan did not end")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        answer.Dispose()
+        main.Dispose()
+        For Each c As SQLiteConnection In {Module1.cnn, Module1.cnnFP}
+            If c IsNot Nothing Then c.Close()
+        Next
+        Module1.cnn = Nothing
+        Module1.cnnFP = Nothing
+        Module1.MyArgs = New Module1.CommandLineOpts
+        Module1.entropy_file = ""
+        Module1.factory_config()
+        SynchronizationContext.SetSynchronizationContext(oldContext)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", oldXdg)
+        Try
+            Directory.Delete(root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Function P(name As String) As String
+        Return Path.Combine(data, name)
+    End Function
+
+    ' Yes, OK or the first button on each dialog; the target folder in the folder chooser.
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f Is main Or Not f.Visible Or TypeOf f Is DetailViewForm Then Continue For
+            Dim fields As IEnumerable(Of FieldInfo) = f.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Concat(
+                f.GetType.BaseType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance))
+            Dim texts As IEnumerable(Of String) = From fi In fields Where fi.FieldType Is GetType(String) Select CStr(fi.GetValue(f))
+            dialogs.Add(f.Text & ": " & String.Join(" ", texts.Concat(From c In AllControls(f) Where TypeOf c Is Label Select c.Text)))
+            Dim chooser As FolderBrowserDialog = (From fi In fields Select TryCast(fi.GetValue(f), FolderBrowserDialog)).FirstOrDefault(Function(d) d IsNot Nothing)
+            If chooser IsNot Nothing Then
+                chooser.SelectedPath = target
+                f.DialogResult = DialogResult.OK
+                Continue For
+            End If
+            Dim buttons As List(Of Button) = (From c In AllControls(f) Where TypeOf c Is Button AndAlso c.Visible Select CType(c, Button)).ToList
+            Dim pick As Button = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" Or b.Name = "OK_Button")
+            If pick Is Nothing Then pick = buttons.FirstOrDefault()
+            If pick Is Nothing Then f.Close() Else pick.PerformClick()
+        Next
+    End Sub
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    Private Shared Function ReadZipPart(zip As String, part As String) As String
+        Using z As New ZipFile(zip), r As New StreamReader(z.GetInputStream(z.GetEntry(part)))
+            Return r.ReadToEnd()
+        End Using
+    End Function
+
+    Private Function FileNode(name As String) As TreeNode
+        Return main.resultsview.Nodes(0).Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Name = "file:" & P(name))
+    End Function
+
+    Private Function HitNode(name As String, hit As String) As TreeNode
+        Dim file As TreeNode = FileNode(name)
+        file.Expand()
+        Return file.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = hit)
+    End Function
+
+    Private Sub Highlight(node As TreeNode)
+        main.resultsview.SelectedNode = node
+        Application.DoEvents()
+    End Sub
+
+    ' The hit types of the file's hits in the scan database, and the file's own type, as "h,h|f".
+    Private Function StateOf(name As String) As String
+        Dim q As New SQLiteCommand("SELECT group_concat(hittype) FROM (SELECT hittype FROM hits WHERE path=@P ORDER BY rowid)", Module1.cnn)
+        q.Parameters.AddWithValue("P", P(name))
+        Dim f As New SQLiteCommand("SELECT ftype FROM files WHERE path=@P", Module1.cnn)
+        f.Parameters.AddWithValue("P", P(name))
+        Return CStr(q.ExecuteScalar()) & "|" & CStr(f.ExecuteScalar())
+    End Function
+
+    Private Shared Function Count(con As SQLiteConnection, sql As String, path As String) As Long
+        Dim q As New SQLiteCommand(sql, con)
+        q.Parameters.AddWithValue("P", path.ToLower)
+        Return CLng(q.ExecuteScalar())
+    End Function
+
+    <Fact>
+    Public Sub ExpandingAFileShowsItsHitsAndCheckingItFillsCheckedNodes()
+        Dim file As TreeNode = FileNode("a.txt")
+        Assert.Equal({"stubChild"}, file.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name))
+        file.Expand()
+        Assert.Equal({"4532 0151 1283 0366", "457-55-5462"}, file.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text.Trim).OrderBy(Function(s) s))
+
+        file.Checked = True
+        Dim ids As IEnumerable(Of String) = main.checked_nodes.Cast(Of hit_node_info).Select(Function(h) h.hit_id)
+        Assert.Equal({"file:" & P("a.txt")}.Concat(file.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name)).OrderBy(Function(s) s), ids.OrderBy(Function(s) s))
+        Assert.All(main.checked_nodes.Cast(Of hit_node_info), Sub(h) Assert.Equal(P("a.txt"), h.parent_path))
+        Assert.True(main.EraseCheckedToolStripMenuItem.Enabled)
+        Assert.True(main.RedactCheckedToolStripMenuItem.Enabled)
+
+        ' One hit unchecked unchecks its file; the other hit stays checked.
+        file.Nodes(0).Checked = False
+        Assert.False(file.Checked)
+        Assert.Equal({file.Nodes(1).Name}, main.checked_nodes.Cast(Of hit_node_info).Select(Function(h) h.hit_id))
+        Assert.False(main.EraseCheckedToolStripMenuItem.Enabled)
+        file.Nodes(1).Checked = False
+        Assert.Equal(0, main.checked_nodes.Count)
+        Assert.False(main.RedactCheckedToolStripMenuItem.Enabled)
+    End Sub
+
+    ' Secure erase overwrites and deletes; secure move copies to the chosen folder first.
+    <Theory>
+    <InlineData("erase", "highlighted")>
+    <InlineData("erase", "checked")>
+    <InlineData("move", "highlighted")>
+    <InlineData("move", "checked")>
+    Public Sub SecureEraseAndMoveTakeTheFileAwayAndRecordIt(action As String, how As String)
+        Dim content As String = File.ReadAllText(P("b.txt"))
+        Dim item As ToolStripMenuItem
+        If how = "highlighted" Then
+            Highlight(FileNode("b.txt"))
+            item = If(action = "erase", main.EraseHighlightedToolStripMenuItem, main.MoveHighlightedToolStripMenuItem)
+        Else
+            FileNode("b.txt").Checked = True
+            item = If(action = "erase", main.EraseCheckedToolStripMenuItem, main.MoveCheckedToolStripMenuItem)
+        End If
+        item.PerformClick()
+
+        Assert.False(File.Exists(P("b.txt")))
+        Assert.Equal(action = "move", File.Exists(Path.Combine(target, "b.txt")))
+        If action = "move" Then Assert.Equal(content, File.ReadAllText(Path.Combine(target, "b.txt")))
+        Dim state As Module1.HitType = If(action = "erase", Module1.HitType.shredded, Module1.HitType.moved)
+        Assert.Equal(CInt(state) & "|" & CInt(state), StateOf("b.txt"))
+        Assert.Null(FileNode("b.txt"))
+        Assert.Equal(0, main.checked_nodes.Count)
+        Assert.DoesNotContain(dialogs, Function(d) d.Contains("Errors"))
+    End Sub
+
+    ' One hit redacted in a text file; all hits of a .docx and of a Word 97-2003 file.
+    <Theory>
+    <InlineData("a.txt", "457-55-5462")>
+    <InlineData("report.docx", "401-64-7722")>
+    <InlineData("memo.doc", "287-65-4321")>
+    Public Sub RedactMasksTheHitInTheFileAndRecordsIt(name As String, hit As String)
+        Dim read As Func(Of String) = Function() If(name.EndsWith(".docx"),
+            ReadZipPart(P(name), "word/document.xml"),
+            Text.Encoding.ASCII.GetString(File.ReadAllBytes(P(name))))
+        Dim before As String = read()
+        If name = "a.txt" Then
+            Highlight(HitNode(name, hit))
+            main.RedactHighlightedToolStripMenuItem.PerformClick()
+        Else
+            Highlight(FileNode(name))
+            main.redactall.PerformClick()
+        End If
+
+        Dim after As String = read()
+        Assert.Equal(before.Replace(hit, New String("X"c, hit.Length)), after)
+        If name = "a.txt" Then
+            ' The other hit stays, in the file and in the tree.
+            Assert.Equal(CInt(Module1.HitType.redacted) & ",0|0", StateOf(name))
+            Assert.Equal({"4532 0151 1283 0366"}, FileNode(name).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text.Trim))
+        Else
+            Assert.Equal(CInt(Module1.HitType.redactall) & "|" & CInt(Module1.HitType.redactall), StateOf(name))
+            Assert.Null(FileNode(name))
+        End If
+    End Sub
+
+    <Fact>
+    Public Sub FalsePositiveLeavesTheResultsAndUndoBringsItBack()
+        Highlight(FileNode("b.txt"))
+        main.MarkHighlightedToolStripMenuItem.PerformClick()
+        Assert.Null(FileNode("b.txt"))
+        Assert.Contains(P("b.txt"), main.ListBox_FP_View.Items.Cast(Of String))
+        Assert.Equal(CInt(Module1.HitType.FP) & "|" & CInt(Module1.HitType.FP), StateOf("b.txt"))
+        Assert.Equal(1L, Count(Module1.cnn, "SELECT count(*) FROM FP WHERE path=@P", P("b.txt")))
+        Assert.True(main.UndoLastFalsePositiveToolStripMenuItem.Enabled)
+
+        main.UndoLastFalsePositiveToolStripMenuItem.PerformClick()
+        Assert.NotNull(FileNode("b.txt"))
+        Assert.DoesNotContain(P("b.txt"), main.ListBox_FP_View.Items.Cast(Of String))
+        Assert.Equal("0|0", StateOf("b.txt"))
+        Assert.Equal(0L, Count(Module1.cnn, "SELECT count(*) FROM FP WHERE path=@P", P("b.txt")))
+        Assert.False(main.UndoLastFalsePositiveToolStripMenuItem.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub MustKeepMarksTheFileFalsePositiveAndAddsItToTheGlobalIgnoreList()
+        Highlight(FileNode("b.txt"))
+        main.mustkeepitem.PerformClick()
+        Assert.Null(FileNode("b.txt"))
+        Assert.Equal(1L, Count(Module1.cnn, "SELECT count(*) FROM FP WHERE path=@P", P("b.txt")))
+        Assert.Equal(1L, Count(Module1.cnnFP, "SELECT count(*) FROM FP WHERE path=@P AND SHA1<>''", P("b.txt")))
+        Assert.Equal(2, dialogs.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CopyPutsTheHighlightedHitOrTheFilePathOnTheClipboard()
+        Highlight(HitNode("a.txt", "457-55-5462"))
+        main.toolstrip_copy.PerformClick()
+        Assert.Equal("457-55-5462", Clipboard.GetText().Trim)
+        Highlight(FileNode("b.txt"))
+        main.toolstrip_copy.PerformClick()
+        Assert.Equal(P("b.txt"), Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub WhatIsThisNamesTheMatchOfTheHighlightedHit()
+        Highlight(HitNode("a.txt", "4532 0151 1283 0366"))
+        main.toolstrip_hit_huh.PerformClick()
+        Assert.Single(dialogs)
+        Assert.Contains("Credit Card Number", dialogs(0))
+        Assert.Contains("SSN 457-55-5462", dialogs(0))
+    End Sub
+
+    <Fact>
+    Public Sub SortByHitsOrdersTheFilesByTheirHitCountEachWay()
+        Dim order As Func(Of String) = Function() String.Join(",", main.resultsview.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) Path.GetFileName(n.Name) & "=" & CStr(n.Tag)))
+        main.lbl_SortBy_Totalhits.PerformClick()
+        Assert.Equal("b.txt=1,memo.doc=1,report.docx=1,a.txt=2,c.txt=3", order())
+        main.lbl_SortBy_Totalhits.PerformClick()
+        Assert.Equal("c.txt=3,a.txt=2,report.docx=1,memo.doc=1,b.txt=1", order())
+    End Sub
+
+    <Fact>
+    Public Sub ListViewOfAFileLoadsItsHits()
+        Using view As New DetailViewForm(P("c.txt"))
+            view.Show()
+            Dim rows As IEnumerable(Of ListViewItem) = view.ListView1.Items.Cast(Of ListViewItem)
+            Assert.Equal({"321-54-9876", "478-36-1209", "536-90-4399"}, rows.Select(Function(r) r.SubItems(1).Text.Trim).OrderBy(Function(s) s))
+            Assert.All(rows, Sub(r) Assert.Equal(P("c.txt"), r.SubItems(4).Text))
+            view.Close()
+        End Using
+    End Sub
+End Class
