@@ -242,6 +242,14 @@ Partial Friend Module FileTypeScanners
                     Return name_array
                 End Try
                 Return process_bzip_archive(cFile, mbox_path, worker, e, cue, attachment, mbox_path)
+            Case "gz", "tgz"
+                sDebugPrint("Processing GZ")
+                Try
+                    cFile = File.OpenRead(pPath)
+                Catch ex As Exception
+                    Return name_array
+                End Try
+                Return process_gzip_native(cFile, mbox_path, worker, e, cue, attachment, mbox_path)
             Case "pdf" : sDebugPrint("Processing PDF") : Return process_pdf_file3(pPath, mbox_path, worker, e, cue, attachment, mbox_path)
             Case "rtf" : sDebugPrint("Processing RTF") : Return process_rtf_file(pPath, mbox_path, worker, e, cue, attachment, mbox_path)
             Case "pst" : sDebugPrint("Processing PST") : Return process_pst(pPath, mbox_path, worker, e)

@@ -205,10 +205,10 @@ Partial Public Module Module1
             ' A URL that is neither http nor https leaves checkURL empty. The request then fails
             ' and falls into the catch, which stores an empty rule list.
             If URL.StartsWith("http:") Then
-                checkURL = "http://" + Test_URL.Host.ToString + "/robots.txt"
+                checkURL = "http://" + Test_URL.Authority + "/robots.txt"
             End If
             If URL.StartsWith("https:") Then
-                checkURL = "https://" + Test_URL.Host.ToString + "/robots.txt"
+                checkURL = "https://" + Test_URL.Authority + "/robots.txt"
             End If
 
             System.Diagnostics.Debug.WriteLine("URL for robots.txt: " + checkURL)
