@@ -2084,6 +2084,7 @@ Module [SQL]
             For Each pstr As String In list
                 fileparm.Value = pstr
                 q.ExecuteNonQuery()
+                x.Parameters.Clear()
                 x.Parameters.AddWithValue("PATH", pstr)
                 x.ExecuteNonQuery()
             Next
