@@ -107,10 +107,10 @@ Public Class ExportReport
 
         Debug.WriteLine("current step: " & ReportWizard.CurrentStepIndex.ToString)
 
-        ' Going back from the finish page mirrors the forward skips. Scan reports return to the
-        ' field page, and activity reports return to the output page from step 5.
+        ' Going back from the finish page mirrors the forward skips. Scan and hit reports return
+        ' to the field page, and activity reports return to the output page from step 5.
         If ReportWizard.CurrentStepIndex = 6 Then
-            If SpiderReportType = spider4.ReportType.Scan Then
+            If SpiderReportType <> spider4.ReportType.Activity Then
                 Debug.WriteLine("here")
                 ReportWizard.CurrentStepIndex = 5
             End If
