@@ -298,6 +298,7 @@ Module Reporting
                     MatchString = ""
                     scanNo += 1
 
+                    Dim openScan As SQLiteConnection = cnn
                     Try
                         Dim StateToRead As SQLiteConnection
                         Debug.Print("\\\\\\\\\\\\\\\\\\\\\\\ CARRYKEY='" & keyUsed & "'")
@@ -336,6 +337,8 @@ Module Reporting
                                 End If
                             End If
                         End If
+                        ' The hit counts and match types below are read through cnn.
+                        cnn = StateToRead
                         Dim scan As DateTime = GetLastScan(StateToRead)
                         Dim host_str As String = GetHostName(StateToRead)
                         Dim user_str As String = GetUserName(StateToRead)
@@ -380,7 +383,9 @@ Module Reporting
                         Next
                         ' at this point, StateToRead needs to be closed.
                         If Not isStateInUse Then StateToRead.Close()
+                        cnn = openScan
                     Catch ex As Exception
+                        cnn = openScan
                         If MyArgs(ArgOpts.debug) Then WLogDebug("Error writing file report: " & ex.ToString)
                         Debug.WriteLine("Exception: " & ex.ToString)
                         DiscreetBox("Error generating report. Export incomplete.", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
@@ -397,7 +402,6 @@ Module Reporting
             DiscreetBox("Error writing report. Export incomplete.", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
             Exit Sub
         End Try
-        If areWeNinja() Then Exit Sub
         Dim caption As String = "Report successfully generated!"
         Dim title As String = "Report Generated"
         Dim btn1t As String = "Open Report"
@@ -507,6 +511,7 @@ Module Reporting
                     hitstring = ""
                     scanNo += 1
                     'lots to do here, really.
+                    Dim openScan As SQLiteConnection = cnn
                     Try
                         Dim StateToRead As SQLiteConnection
                         If scanState = SQL.GetStateInUse Then
@@ -549,6 +554,8 @@ Module Reporting
 
                         End If
 
+                        ' The hit matches below are read through cnn.
+                        cnn = StateToRead
                         Dim scan As DateTime = GetLastScan(StateToRead)
                         Dim host_str As String = GetHostName(StateToRead)
                         Dim user_str As String = GetUserName(StateToRead)
@@ -618,7 +625,9 @@ Module Reporting
                         hitcommand.Dispose()
                         ' at this point, StateToRead needs to be closed.
                         If Not isStateInUse Then StateToRead.Close()
+                        cnn = openScan
                     Catch ex As Exception
+                        cnn = openScan
                         If MyArgs(ArgOpts.debug) Then WLogDebug("Error writing file report: " & ex.ToString)
                         Debug.WriteLine("Exception: " & ex.ToString)
                         DiscreetBox("Error generating report. Export incomplete.", MsgBoxStyle.Critical, My.Resources.OUR_NAME)

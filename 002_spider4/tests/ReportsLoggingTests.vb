@@ -161,6 +161,26 @@ Public Class ReportsLoggingTests
     End Sub
 
     <Fact>
+    Public Sub ScanReportOfASavedScanCountsItsOwnHitsWithNoScanOpen()
+        Dim d As String = TempDir()
+        Dim db As String = MakeScan(d)
+        cnn.Close()
+        cnn = Nothing
+        ReportSourceFiles.Clear()
+        ReportSourceFiles.Add(db)
+        ReportOutputFile = Path.Combine(d, "saved.csv")
+        SpiderLogAttributes = LogMask.attrPath Or LogMask.attrRegex Or LogMask.attrTotalMatches
+        SpiderReportType = ReportType.Scan
+        Reporting.GenerateScanReport()
+        Dim lines As String() = File.ReadAllLines(ReportOutputFile)
+        Dim header As String() = LogHandler.ParseCSV(lines(0))
+        Dim row As String() = LogHandler.ParseCSV(lines.First(Function(l) l.Contains(Path.Combine(d, "a.txt"))))
+        Assert.Equal("1", row(Array.IndexOf(header, "TOTAL MATCHES")))
+        Assert.Equal("""Social Security Number (US)""", row(Array.IndexOf(header, "REGEX")))
+        Assert.Null(cnn)
+    End Sub
+
+    <Fact>
     Public Sub StatisticsShowTheScanTimesAndPagesAndExportThemToCsv()
         Dim d As String = TempDir()
         MakeScan(d)
