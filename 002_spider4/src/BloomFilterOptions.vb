@@ -7,7 +7,6 @@ Imports System.Text.RegularExpressions
 Public Class BloomFilterOptions
 
     Private bloomOpts As BloomFilterOpt
-    Private patternRegex As String
 
     ''' <summary>
     ''' opts is copied, so the caller's options change only through getBloomFilterOptions after OK.
@@ -23,7 +22,6 @@ Public Class BloomFilterOptions
                                              .noWhitespace = opts.noWhitespace, _
                                              .subGroupExp = opts.subGroupExp, _
                                              .bloomFilterFileName = BloomFilters.generateBloomFileName(patternName)}
-        patternRegex = regex
 
         txt_PatternName.Text = patternName
         txt_BloomFileName.Text = bloomOpts.bloomFilterFileName
@@ -48,7 +46,7 @@ Public Class BloomFilterOptions
         If txt_SubGroupExp.Enabled And subGroup <> String.Empty Then
             Dim groupNames() As String
             Try
-                groupNames = New Regex(patternRegex).GetGroupNames()
+                groupNames = New Regex(txt_Regex.Text).GetGroupNames()
             Catch ex As ArgumentException
                 MsgBox("The pattern's regular expression is not valid, so no sub group can be chosen.", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
                 Exit Sub

@@ -23,8 +23,7 @@ Public Module BloomFilters
         Private bitCount As Integer
         Private hashCount As Integer
 
-        Public Sub New(ByVal numBits As Integer, ByVal numHashes As Integer)
-            If numBits < 1 Or numHashes < 1 Then Throw New ArgumentException("A bloom filter needs at least one bit and one hash.")
+        Private Sub New(ByVal numBits As Integer, ByVal numHashes As Integer)
             bitCount = numBits
             hashCount = numHashes
             ReDim bits((numBits + 7) \ 8 - 1)
@@ -44,27 +43,12 @@ Public Module BloomFilters
             Return idx
         End Function
 
-        Public Sub Add(ByVal value As String)
-            For Each i As Long In bitIndexes(value)
-                bits(CInt(i \ 8)) = bits(CInt(i \ 8)) Or CByte(1 << CInt(i Mod 8))
-            Next
-        End Sub
-
         Public Function Contains(ByVal value As String) As Boolean
             For Each i As Long In bitIndexes(value)
                 If (bits(CInt(i \ 8)) And CByte(1 << CInt(i Mod 8))) = 0 Then Return False
             Next
             Return True
         End Function
-
-        Public Sub Save(ByVal fileName As String)
-            Using w As New BinaryWriter(File.Create(fileName))
-                w.Write(Encoding.ASCII.GetBytes(Magic))
-                w.Write(bitCount)
-                w.Write(hashCount)
-                w.Write(bits)
-            End Using
-        End Sub
 
         ''' <summary>
         ''' Throws InvalidDataException when the file is not a bloom filter file.

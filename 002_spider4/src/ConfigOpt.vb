@@ -20,9 +20,6 @@ Public Module ConfigOpt
         Using fs As New FileStream(path, FileMode.Open, FileAccess.Read)
             doc.Load(fs)
         End Using
-        If doc.DocumentElement Is Nothing Then
-            Throw New XmlException("No root element in " & path)
-        End If
         configDoc = doc
     End Sub
 
@@ -57,7 +54,7 @@ Public Module ConfigOpt
     ''' Sets key to value, adding the element when it is new. Nothing is written until Store.
     ''' </summary>
     Public Sub SetOption(ByVal key As String, ByVal value As String)
-        If configDoc Is Nothing OrElse configDoc.DocumentElement Is Nothing Then Clear()
+        If configDoc Is Nothing Then Clear()
         Dim node As XmlElement = findOption(key)
         If node Is Nothing Then
             node = configDoc.CreateElement(key)
@@ -71,7 +68,6 @@ Public Module ConfigOpt
     ''' Writes the store to path as indented UTF-8 XML, replacing the file.
     ''' </summary>
     Public Sub Store(ByVal path As String)
-        If configDoc Is Nothing Then Clear()
         Dim settings As New XmlWriterSettings
         settings.Indent = True
         settings.Encoding = New UTF8Encoding(False)
@@ -83,7 +79,7 @@ Public Module ConfigOpt
     End Sub
 
     Private Function findOption(ByVal key As String) As XmlElement
-        If configDoc Is Nothing OrElse configDoc.DocumentElement Is Nothing Then Return Nothing
+        If configDoc Is Nothing Then Return Nothing
         Return configDoc.DocumentElement.Item(key)
     End Function
 

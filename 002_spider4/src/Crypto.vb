@@ -49,14 +49,7 @@ Public Module Crypto
     ''' MD5 of the UTF-8 bytes of s, as 32 lower-case hex digits.
     ''' </summary>
     Public Function getMD5Hash(ByVal s As String) As String
-        Using md5 As New MD5CryptoServiceProvider
-            Dim hash As Byte() = md5.ComputeHash(Encoding.UTF8.GetBytes(s))
-            Dim sb As New StringBuilder(hash.Length * 2)
-            For Each b As Byte In hash
-                sb.Append(b.ToString("x2"))
-            Next
-            Return sb.ToString
-        End Using
+        Return LogHandler.stringMD5(s)
     End Function
 
     Private Function makeCipher() As RijndaelManaged

@@ -30,12 +30,8 @@ Partial Public Class Form1
 
         ' A settings file from the command line replaces current.xml; the registry settings are
         ' read only when no settings file is in use.
-        If MyArgs(ArgOpts.XMLconfig) Then
-            factory_config()
-            read_XML_config(MyArgs.GetXMLConfigPath)
-        Else
-            last_config()
-        End If
+        factory_config()
+        If Not ReadConf() Then last_config()
         If Not MyArgs(ArgOpts.XMLconfig) Then
             read_registry_config()
         End If

@@ -71,11 +71,6 @@ Partial Public Class Form1
             Return
         End If
 
-        If Not TypeOf e.UserState Is formUpdateStruct Then
-            SetSpiderProgressField(e.UserState.ToString)
-            Return
-        End If
-
         Dim fus As formUpdateStruct = CType(e.UserState, formUpdateStruct)
         Try
             Select Case fus.updateType
@@ -374,7 +369,6 @@ Partial Public Class Form1
             q.Dispose()
 
             hits = Delegate_Content_Type(contentType, tmp, worker, e, False, 0)
-            If hits Is Nothing Then hits = New ArrayList
             If Not areAllFileMinsMet(tmp) Then hits.Clear()
 
             SQL.SetFileScanState(tmp, lastModified.ToString, Now.ToString, lastModified.ToString, (Now - scanStart).ToString)

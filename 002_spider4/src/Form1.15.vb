@@ -232,7 +232,6 @@ Partial Public Class Form1
     Private Sub dropFileFromTree(ByVal path As String)
         Dim family As New hit_node_info("file:" & path, "", path)
         evictFamilyfromChecked(family)
-        If checked_nodes.Contains("file:" & path) Then checked_nodes.Remove("file:" & path)
         If resultsview.Nodes.Count > 0 Then resultsview.Nodes(0).Nodes.RemoveByKey("file:" & path)
         ViewPanelFill()
         updateCounterText()
@@ -345,18 +344,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FPmenuitem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FPmenuitem.Click
-        Dim node As TreeNode = getActionNode(e)
-        If node Is Nothing OrElse Not node.Name.StartsWith("file:") Then Exit Sub
-        If Not SpiderRunMode = RunMode.Disk Then Exit Sub
-        Dim filesListID As New ArrayList
-        filesListID.Add(node.Name.Substring(5))
-
-        Dim BitArray_FP_Retcodes As BitArray = MarkFilesFalsePositive(filesListID)
-        If BitArray_FP_Retcodes.Count = 1 AndAlso BitArray_FP_Retcodes(0) Then
-            FalsePositiveUndoStack.Push(CStr(filesListID(0)))
-            UndoLastFalsePositiveToolStripMenuItem.Enabled = True
-            dropFileFromTree(CStr(filesListID(0)))
-        End If
+        markActionFileFalsePositive(e)
     End Sub
 
     ''' <summary>
@@ -364,9 +352,18 @@ Partial Public Class Form1
     ''' this scan, then adds it (with the hash just stored) to the Global Ignore list.
     ''' </summary>
     Private Sub mustkeepitem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mustkeepitem.Click
+        Dim filesList As ArrayList = markActionFileFalsePositive(e)
+        If filesList IsNot Nothing Then AddFilesToGlobalIgnore(filesList)
+    End Sub
+
+    ''' <summary>
+    ''' Marks the highlighted (or dropped) file as a false positive (disk mode only) and takes it off
+    ''' the tree. Returns the list holding its path when it was marked, else Nothing.
+    ''' </summary>
+    Private Function markActionFileFalsePositive(ByVal e As EventArgs) As ArrayList
         Dim node As TreeNode = getActionNode(e)
-        If node Is Nothing OrElse Not node.Name.StartsWith("file:") Then Exit Sub
-        If Not SpiderRunMode = RunMode.Disk Then Exit Sub
+        If node Is Nothing OrElse Not node.Name.StartsWith("file:") Then Return Nothing
+        If Not SpiderRunMode = RunMode.Disk Then Return Nothing
         Dim filesList As New ArrayList
         filesList.Add(node.Name.Substring(5))
 
@@ -375,9 +372,10 @@ Partial Public Class Form1
             FalsePositiveUndoStack.Push(CStr(filesList(0)))
             UndoLastFalsePositiveToolStripMenuItem.Enabled = True
             dropFileFromTree(CStr(filesList(0)))
-            AddFilesToGlobalIgnore(filesList)
+            Return filesList
         End If
-    End Sub
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' Sends the highlighted file to the Recycle Bin and records it as recycled; on exit the user

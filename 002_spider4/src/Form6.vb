@@ -20,8 +20,8 @@ Public Class Form6
 
         keepExts = CType(keep.Clone(), Hashtable)
         skipExts = CType(skip.Clone(), Hashtable)
-        txt_KeepExts.Text = ExtsToText(keepExts)
-        txt_SkipExts.Text = ExtsToText(skipExts)
+        txt_KeepExts.Text = String.Join(" ", sortedKeys(keepExts))
+        txt_SkipExts.Text = String.Join(" ", sortedKeys(skipExts))
         If skipOnly Then
             lbl_KeepExts.Enabled = False
             txt_KeepExts.Enabled = False
@@ -34,12 +34,6 @@ Public Class Form6
 
     Public Function GetSkipExts() As Hashtable
         Return skipExts
-    End Function
-
-    Private Function ExtsToText(ByVal exts As Hashtable) As String
-        Dim keys As New ArrayList(exts.Keys)
-        keys.Sort()
-        Return String.Join(" ", CType(keys.ToArray(GetType(String)), String()))
     End Function
 
     ''' <summary>

@@ -32,9 +32,7 @@ Public Class Form8
         Select Case Form8_State
             Case Form8_Dispo.SkipPaths
                 Me.Text = "Skipped Paths"
-                Dim keys As New ArrayList(skipPaths.Keys)
-                keys.Sort()
-                txt_Paths.Lines = CType(keys.ToArray(GetType(String)), String())
+                txt_Paths.Lines = sortedKeys(skipPaths)
         End Select
     End Sub
 

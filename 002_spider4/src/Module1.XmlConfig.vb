@@ -143,7 +143,7 @@ Partial Public Module Module1
         ConfigOpt.Store(path)
     End Sub
 
-    Private Function sortedKeys(ByVal table As Hashtable) As String()
+    Friend Function sortedKeys(ByVal table As Hashtable) As String()
         Dim keys As New List(Of String)
         For Each key As Object In table.Keys
             keys.Add(CStr(key))
@@ -193,7 +193,7 @@ Partial Public Module Module1
         DecryptScans = EncryptScanBy.askEachTime
         EncryptFPdb = EncryptScanBy.BLAH
         defaultKeyFilePath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Spider\" & My.Resources.Entropy_File
-        defaultFPdbKeyFilePath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Spider\" & My.Resources.Entropy_File
+        defaultFPdbKeyFilePath = defaultKeyFilePath
         SpiderUseBloomFilter = False
         SpiderScanAll = False
         SpiderSkipAll = False

@@ -33,9 +33,6 @@ Namespace Global.SpiderPluginInterfaces
     ''' </summary>
     Public Class sHost
 
-        Public Sub New()
-        End Sub
-
         ''' <summary>
         ''' Returns the location string loc with one more element, for example
         ''' add_loc_node("", "Line", "12", False, "") gives
