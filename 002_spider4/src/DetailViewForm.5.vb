@@ -370,7 +370,7 @@ Partial Public Class DetailViewForm
                 'redaction finished!
                 ListView1.Items.RemoveAt(item)
                 'check if that file still has hits
-                If SQL.countHitsInFile(targetPath, False) = 0 Then
+                If SQL.countHitsInFile(targetPath, True) = 0 Then
                     'if it doesn't, update the state and reload the file list
                     SQL.SetFileDisposalState(targetPath, HitType.redactall)
                     ' With the combined entry selected, only the results are reloaded. Otherwise

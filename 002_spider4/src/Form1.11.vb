@@ -139,19 +139,8 @@ Partial Public Class Form1
             ' prefix, as in DetailViewToolStripMenuItem_Click.
             Dim fullPath As String = MovedTreeNode.Name.Substring(5)
 
-            If (MsgBox("Do you want to mark this file as a False Positive?", MsgBoxStyle.YesNo, "Mark as False Positive?") = MsgBoxResult.Yes) Then
-                ' The undo stack and the tree change only if the database update succeeds. On
-                ' failure the node stays in the tree.
-                If SQL.SetFileDisposalState(fullPath, HitType.FP) Then
-                    FalsePositiveUndoStack.Push(fullPath)
-                    Me.UndoLastFalsePositiveToolStripMenuItem.Enabled = True  ' turn on undo falsepositive toolstrip
-
-                    ' remove the tree node, update the counts, update the viewpanels
-                    MovedTreeNode.Remove()
-                    updateCounterText()
-                    ViewPanelFill()
-                End If
-            End If
+            ' The marking is done by the same handler as the menu item, which asks to confirm.
+            FPmenuitem_Click(sender, e)
         End If
         ' The highlight from DragEnter is cleared here whatever the user answered, because
         ' DragLeave is not raised after a drop.

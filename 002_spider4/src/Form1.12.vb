@@ -140,6 +140,7 @@ Partial Public Class Form1
                 ' "stubChild" as its child argument.
                 AddResults(SSPF(lastNode), SSPF("stubChild"), Nothing)
                 ViewPanelFill()
+                updateCounterText()
 
                 ' ViewPanelFill may change the false positive list, so both buttons are re-enabled
                 ' only when exactly one item in it is still selected.

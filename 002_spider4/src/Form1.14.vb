@@ -124,6 +124,7 @@ Partial Public Class Form1
 
                 ViewPanelFill()
                 updateCounterText()
+                If resultsview.Nodes.Count > 0 Then startSortPanel()
 
                 Dim iNotices As Integer = SQL.CountScanNotices("*")
                 button_NoticesDialog.Text = "Notices (" & CStr(iNotices) & ")"

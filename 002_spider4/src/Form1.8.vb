@@ -156,7 +156,7 @@ Partial Public Class Form1
 
     ' Event handler for the Redact All menu item.
     Private Sub redactallmenuitem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles redactall.Click
-        Dim node As TreeNode = resultsview.SelectedNode 'Identify the node you're trying to redact from
+        Dim node As TreeNode = getActionNode(e) 'Identify the node you're trying to redact from
         Dim redactBytes As New ArrayList
 
         'Redact only works on Files, not "hit info".  Verify node selected is a file node, obtain full path of the file

@@ -267,6 +267,7 @@ Partial Public Class Form1
         Select Case Microsoft.VisualBasic.Left(node.Name, 5)
             Case "file:"
                 OpenFileToolStripMenuItem.Enabled = True
+                OpenInNotepadToolStripMenuItem.Enabled = True
                 OpenFolderToolStripMenuItem.Enabled = True
                 EraseHighlightedToolStripMenuItem.Enabled = True
                 MoveHighlightedToolStripMenuItem.Enabled = True
@@ -289,6 +290,7 @@ Partial Public Class Form1
 
             Case "subNo"
                 OpenFileToolStripMenuItem.Enabled = False
+                OpenInNotepadToolStripMenuItem.Enabled = False
                 OpenFolderToolStripMenuItem.Enabled = False
                 EraseHighlightedToolStripMenuItem.Enabled = False
                 MoveHighlightedToolStripMenuItem.Enabled = False
@@ -302,6 +304,7 @@ Partial Public Class Form1
             Case Else 'Results clicked
 
                 OpenFileToolStripMenuItem.Enabled = False
+                OpenInNotepadToolStripMenuItem.Enabled = False
                 OpenFolderToolStripMenuItem.Enabled = False
                 EraseHighlightedToolStripMenuItem.Enabled = False
                 MoveHighlightedToolStripMenuItem.Enabled = False
@@ -640,7 +643,7 @@ Partial Public Class Form1
                             ' The count comes from the database after this hit's state was set, so
                             ' it reaches zero only once every hit in the file has been recorded as
                             ' redacted.
-                            If SQL.countHitsInFile(parent, False) = 0 Then
+                            If SQL.countHitsInFile(parent, True) = 0 Then
                                 ' if there are now no hits, the file has been completely redacted and Spider should cede it 
                                 '  from the result tree.  To track the summary step, we WILL want to leave it in the SSDB.
                                 SQL.SetFileDisposalState(parent, Module1.HitType.redactall)

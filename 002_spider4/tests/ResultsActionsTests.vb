@@ -152,6 +152,12 @@ Public Class ResultsActionsTests
         Return CLng(q.ExecuteScalar())
     End Function
 
+    ' Drops the file's node on a bucket, as a drag from the tree does.
+    Private Sub DropOn(bucket As ListBox, name As String)
+        Dim args As New DragEventArgs(New DataObject(FileNode(name)), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(bucket, {args})
+    End Sub
+
     <Fact>
     Public Sub ExpandingAFileShowsItsHitsAndCheckingItFillsCheckedNodes()
         Dim file As TreeNode = FileNode("a.txt")
@@ -236,6 +242,7 @@ Public Class ResultsActionsTests
 
     <Fact>
     Public Sub FalsePositiveLeavesTheResultsAndUndoBringsItBack()
+        Dim counter As String = main.lbl_counter.Text
         Highlight(FileNode("b.txt"))
         main.MarkHighlightedToolStripMenuItem.PerformClick()
         Assert.Null(FileNode("b.txt"))
@@ -250,6 +257,53 @@ Public Class ResultsActionsTests
         Assert.Equal("0|0", StateOf("b.txt"))
         Assert.Equal(0L, Count(Module1.cnn, "SELECT count(*) FROM FP WHERE path=@P", P("b.txt")))
         Assert.False(main.UndoLastFalsePositiveToolStripMenuItem.Enabled)
+        Assert.Equal(counter, main.lbl_counter.Text)
+    End Sub
+
+    ' A file dropped on the False Positives or Redacted bucket is acted on, not the highlighted one.
+    <Fact>
+    Public Sub DroppingAFileOnABucketMarksOrRedactsThatFile()
+        Dim a As String = File.ReadAllText(P("a.txt"))
+        Highlight(FileNode("a.txt"))
+        DropOn(main.ListBox_FP_View, "b.txt")
+        Assert.Null(FileNode("b.txt"))
+        Assert.Equal(1L, Count(Module1.cnn, "SELECT count(*) FROM FP WHERE path=@P AND SHA1<>''", P("b.txt")))
+        DropOn(main.ListBox_MK_View, "c.txt")
+        Assert.Equal("SSN XXXXXXXXXXX, XXXXXXXXXXX and XXXXXXXXXXX." & vbLf, File.ReadAllText(P("c.txt")))
+        Assert.Equal(a, File.ReadAllText(P("a.txt")))
+        Assert.Equal(CInt(Module1.HitType.redactall), CInt(StateOf("c.txt").Split("|"c)(1)))
+    End Sub
+
+    ' Redacting every hit of a file, through Redact Checked or the list view, makes it redacted all.
+    <Theory>
+    <InlineData("checked")>
+    <InlineData("list view")>
+    Public Sub RedactingTheLastHitOfAFileMovesItToTheRedactedBucket(how As String)
+        If how = "checked" Then
+            FileNode("c.txt").Expand()
+            FileNode("c.txt").Checked = True
+            main.RedactCheckedToolStripMenuItem.PerformClick()
+        Else
+            Using view As New DetailViewForm(P("c.txt"))
+                view.Show()
+                For i As Integer = 1 To 3
+                    view.ListView1.Items(0).Selected = True
+                    view.RedactHighlightedToolStripMenuItem.PerformClick()
+                Next
+                view.Close()
+            End Using
+        End If
+        Assert.Equal("SSN XXXXXXXXXXX, XXXXXXXXXXX and XXXXXXXXXXX." & vbLf, File.ReadAllText(P("c.txt")))
+        Assert.Equal(CInt(Module1.HitType.redactall), CInt(StateOf("c.txt").Split("|"c)(1)))
+        If how = "checked" Then Assert.Contains(P("c.txt"), main.ListBox_MK_View.Items.Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub OpenInNotepadFollowsOpenFile()
+        Highlight(FileNode("a.txt"))
+        Assert.True(main.OpenInNotepadToolStripMenuItem.Enabled)
+        Highlight(HitNode("a.txt", "457-55-5462"))
+        Assert.False(main.OpenInNotepadToolStripMenuItem.Enabled)
     End Sub
 
     <Fact>
@@ -284,6 +338,7 @@ Public Class ResultsActionsTests
     <Fact>
     Public Sub SortByHitsOrdersTheFilesByTheirHitCountEachWay()
         Dim order As Func(Of String) = Function() String.Join(",", main.resultsview.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) Path.GetFileName(n.Name) & "=" & CStr(n.Tag)))
+        Assert.True(main.lbl_SortBy_Filepath.Enabled And main.lbl_SortBy_Totalhits.Enabled)
         main.lbl_SortBy_Totalhits.PerformClick()
         Assert.Equal("b.txt=1,memo.doc=1,report.docx=1,a.txt=2,c.txt=3", order())
         main.lbl_SortBy_Totalhits.PerformClick()
