@@ -451,7 +451,7 @@ Partial Public Class DetailViewForm
         ' backward pages end right before the first. Showing 51 to 100, GT sets min to 101 and LT
         ' sets max to 50.
         If pivotDirection = SQLMatchType.GT Then
-            shownhitcount_min = shownhitcount_max + 1
+            shownhitcount_min = If(pivotRowID = 0, 1, shownhitcount_max + 1)
         ElseIf pivotDirection = SQLMatchType.LT Then
             shownhitcount_max = shownhitcount_min - 1
         End If

@@ -167,15 +167,15 @@ Partial Public Class DetailViewForm
             Dim after As String = rtfEscapeFormat(Mid(context, hitloc + hit.Length))
 
             If before.Length > 0 Then
-                before = "\" & before
+                before = " " & before
             End If
 
             If after.Length > 0 Then
-                after = "\" & after
+                after = " " & after
             End If
 
             'create rtf formatting string
-            Dim rtfText As String = rtfFormatHeader & "\fs16" & before & "\fs24\b\" & rtfEscapeFormat(hit) & "\b0 \fs16" & after & " " & rtfFormatFooter
+            Dim rtfText As String = rtfFormatHeader & "\fs16" & before & "\fs24\b " & rtfEscapeFormat(hit) & "\b0 \fs16" & after & " " & rtfFormatFooter
 
             ' RTF \fs sizes are in half-points, so the surrounding context shows at 8 pt and the
             ' hit in bold at 12 pt.
@@ -391,6 +391,17 @@ Partial Public Class DetailViewForm
                 Me.Cursor = Cursors.Default
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Redacts the checked hits one by one, each highlighted in turn and redacted as Redact
+    ''' Highlighted does.
+    ''' </summary>
+    Private Sub RedactCheckedToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RedactCheckedToolStripMenuItem.Click
+        For Each item As ListViewItem In ListView1.CheckedItems.Cast(Of ListViewItem).ToList
+            item.Selected = True
+            RedactHighlightedToolStripMenuItem_Click(sender, e)
+        Next
     End Sub
 
     Private Sub toolstrip_hit_huh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolstrip_hit_huh.Click

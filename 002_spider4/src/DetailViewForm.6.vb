@@ -225,6 +225,28 @@ Partial Public Class DetailViewForm
         Me.toggleButtonAbility()
     End Sub
 
+    ''' <summary>
+    ''' Secure Erase and Secure Move of the selected files, through the main window's own actions.
+    ''' When any file went, the lists are reloaded and the selection restored near its old place.
+    ''' </summary>
+    Private Sub toolstrip_file_serase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolstrip_file_serase.Click, toolstrip_file_smove.Click
+        Dim files_list As New ArrayList
+        For Each li As ListViewItem In Me.listView_FileList.SelectedItems
+            files_list.Add(li.SubItems(0).Text)
+        Next
+        Dim index As Integer = Me.listView_FileList.SelectedItems(0).Index
+        Dim retcodes As BitArray = If(sender Is toolstrip_file_smove, Form1.MoveFilesSecurely(files_list), Form1.EraseFilesSecurely(files_list))
+        If Not retcodes.Cast(Of Boolean).Contains(True) Then Exit Sub
+        Me.madeChange = True
+        Me.loadFileNames()
+        If Me.listView_FileList.Items.Count > 0 Then
+            If index > Me.listView_FileList.Items.Count - 1 Then index = Me.listView_FileList.Items.Count - 1
+            Me.listView_FileList.Items(index).Selected = True
+        End If
+        Me.loadFileResults(0, SQLMatchType.GT)
+        Me.toggleButtonAbility()
+    End Sub
+
 #End Region
 
 #Region " File List Selection "
@@ -646,9 +668,26 @@ Partial Public Class DetailViewForm
     Private Sub lbl_FileList_Select_None_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lbl_FileList_Select_None.MouseUp
         Me.lbl_FileList_Select_None.Font = myFontNormal
     End Sub
+
+    Private Sub lbl_FP_Select_All_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbl_FP_Select_All.Click, lbl_FP_Select_None.Click
+        For Each item As ListViewItem In Me.listView_FalsePositive_Files.Items
+            item.Selected = sender Is Me.lbl_FP_Select_All
+        Next
+        Me.loadFileResults(0, SQLMatchType.GT)
+        Me.toggleButtonAbility()
+    End Sub
+
+    ''' <summary>
+    ''' The hit list highlights one row at a time, so its All / None / Inverse set the check boxes.
+    ''' </summary>
+    Private Sub label_SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles label_SelectAll.Click, label_SelectNone.Click, label_SelectInverse.Click
+        For Each item As ListViewItem In Me.ListView1.Items
+            item.Checked = If(sender Is Me.label_SelectInverse, Not item.Checked, sender Is Me.label_SelectAll)
+        Next
+    End Sub
 #End Region
 
-    Private Sub listView_FileList_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listView_FileList.MouseClick
+    Private Sub listView_FileList_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listView_FileList.MouseClick, listView_FalsePositive_Files.MouseClick
         Me.loadFileResults(0, SQLMatchType.GT)
         Me.toggleButtonAbility()
     End Sub
@@ -747,6 +786,14 @@ Partial Public Class DetailViewForm
         End If
         Me.loadFileResults(0, SQLMatchType.GT) 'SPECIALFIX: don't remove
 
+    End Sub
+
+    Private Sub button_AddToGlobalIgnore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_AddToGlobalIgnore.Click
+        Dim filesList As New ArrayList
+        For Each li As ListViewItem In Me.listView_FalsePositive_Files.SelectedItems
+            filesList.Add(li.SubItems(0).Text)
+        Next
+        Form1.AddFilesToGlobalIgnore(filesList)
     End Sub
 
 #End Region

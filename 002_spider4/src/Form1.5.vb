@@ -74,7 +74,7 @@ Partial Public Class Form1
     ''' the user. The returned BitArray has one bit per input path, and bit i is True only when
     ''' filesList(i) was fully handled. Callers use it to put check marks back on the right items.
     ''' </summary>
-    Private Function AddFilesToGlobalIgnore(ByVal filesList As System.Collections.ArrayList) As BitArray
+    Friend Function AddFilesToGlobalIgnore(ByVal filesList As System.Collections.ArrayList) As BitArray
 
         ' An empty list gives an empty BitArray and no prompts. Declining the confirmation gives
         ' all False.
@@ -299,7 +299,7 @@ Partial Public Class Form1
     ''' Copies each file to a chosen folder, wipes the original, and records it as moved. Bit i is
     ''' True only when the copy, the wipe and the database mark all succeeded for filesList(i).
     ''' </summary>
-    Private Function MoveFilesSecurely(ByVal filesList As System.Collections.ArrayList) As BitArray
+    Friend Function MoveFilesSecurely(ByVal filesList As System.Collections.ArrayList) As BitArray
         Dim CBArray As BitArray = New BitArray(filesList.Count, False)
         ' The folder is chosen before the count check, so even an empty list shows the folder
         ' dialog first.
@@ -497,7 +497,7 @@ Partial Public Class Form1
     ''' Wipes each file in place and records it as shredded. Bit i is True when the wipe of
     ''' filesList(i) succeeded.
     ''' </summary>
-    Private Function EraseFilesSecurely(ByVal filesList As System.Collections.ArrayList) As BitArray
+    Friend Function EraseFilesSecurely(ByVal filesList As System.Collections.ArrayList) As BitArray
         Dim CBArray As BitArray = New BitArray(filesList.Count, False)
         Dim fileCount As Integer = filesList.Count
         Dim msg As String = ""

@@ -355,4 +355,92 @@ Public Class ResultsActionsTests
             view.Close()
         End Using
     End Sub
+
+    ' A click on the row of the given path, as the user makes it: that row alone selected.
+    Private Shared Sub ClickRow(list As ListView, path As String)
+        For Each row As ListViewItem In list.Items
+            row.Selected = row.Text = path
+        Next
+        GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+    End Sub
+
+    Private Shared Function Hits(view As DetailViewForm) As IEnumerable(Of String)
+        Return view.ListView1.Items.Cast(Of ListViewItem).Select(Function(r) r.SubItems(1).Text.Trim).OrderBy(Function(s) s).ToList
+    End Function
+
+    <Fact>
+    Public Sub ListViewShowsAHitInItsWholeContextAndAnotherFileFromItsFirstHit()
+        Using view As New DetailViewForm(P("c.txt"))
+            view.Show()
+            view.ListView1.Items(0).Selected = True
+            Assert.Equal(view.ListView1.Items(0).SubItems(2).Text.Trim, view.rtfContext.Text.Trim)
+            ClickRow(view.listView_FileList, P("a.txt"))
+            Assert.Equal("Showing 1 to 2 out of 2 hits", view.Label1.Text)
+            Assert.False(view.button_PrevPage.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListViewChecksHitsAndRedactsTheCheckedOnes()
+        Using view As New DetailViewForm(P("c.txt"))
+            view.Show()
+            view.label_SelectAll.PerformClick()
+            Assert.Equal(3, view.ListView1.CheckedItems.Count)
+            view.label_SelectNone.PerformClick()
+            Assert.Equal(0, view.ListView1.CheckedItems.Count)
+            Dim kept As ListViewItem = view.ListView1.Items(0)
+            kept.Checked = True
+            view.label_SelectInverse.PerformClick()
+            Assert.Equal(2, view.ListView1.CheckedItems.Count)
+            Assert.False(kept.Checked)
+            Dim redacted As List(Of String) = view.ListView1.CheckedItems.Cast(Of ListViewItem).Select(Function(r) r.SubItems(1).Text.Trim).ToList
+            Dim expected As String = File.ReadAllText(P("c.txt"))
+            For Each hit As String In redacted
+                expected = expected.Replace(hit, New String("X"c, hit.Length))
+            Next
+
+            view.RedactCheckedToolStripMenuItem.PerformClick()
+            Assert.Equal(expected, File.ReadAllText(P("c.txt")))
+            Assert.Equal({kept.SubItems(1).Text.Trim}, Hits(view))
+            Assert.Equal(2, StateOf("c.txt").Split("|"c)(0).Split(","c).Count(Function(t) t = CStr(CInt(Module1.HitType.redacted))))
+            Assert.True(view.wasChangeMade)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("erase")>
+    <InlineData("move")>
+    Public Sub ListViewSecureEraseAndMoveTakeTheSelectedFileAway(action As String)
+        Using view As New DetailViewForm(P("b.txt"))
+            view.Show()
+            Dim button As ToolStripButton = If(action = "erase", view.toolstrip_file_serase, view.toolstrip_file_smove)
+            button.PerformClick()
+            Assert.False(File.Exists(P("b.txt")))
+            Assert.Equal(action = "move", File.Exists(Path.Combine(target, "b.txt")))
+            Dim state As Module1.HitType = If(action = "erase", Module1.HitType.shredded, Module1.HitType.moved)
+            Assert.Equal(CInt(state) & "|" & CInt(state), StateOf("b.txt"))
+            Assert.DoesNotContain(P("b.txt"), view.listView_FileList.Items.Cast(Of ListViewItem).Select(Function(r) r.Text))
+            Assert.Contains(P("b.txt"), If(action = "erase", view.listView_SecurelyErased, view.listView_SecurelyMoved).Items.Cast(Of ListViewItem).Select(Function(r) r.Text))
+            Assert.True(view.wasChangeMade)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListViewFalsePositivesTabShowsTheHitsAndAddsToTheGlobalIgnoreList()
+        Highlight(FileNode("b.txt"))
+        main.MarkHighlightedToolStripMenuItem.PerformClick()
+        Using view As New DetailViewForm(P("c.txt"))
+            view.Show()
+            view.tabCtrl_FileView.SelectedIndex = 1
+            ClickRow(view.listView_FalsePositive_Files, P("b.txt"))
+            Assert.Equal({"412-77-3301"}, Hits(view))
+            view.lbl_FP_Select_None.PerformClick()
+            Assert.Equal(0, view.listView_FalsePositive_Files.SelectedItems.Count)
+            Assert.Empty(Hits(view))
+            view.lbl_FP_Select_All.PerformClick()
+            Assert.Equal(1, view.listView_FalsePositive_Files.SelectedItems.Count)
+            view.button_AddToGlobalIgnore.PerformClick()
+            Assert.Equal(1L, Count(Module1.cnnFP, "SELECT count(*) FROM FP WHERE path=@P AND SHA1<>''", P("b.txt")))
+        End Using
+    End Sub
 End Class
