@@ -46,7 +46,7 @@ Partial Friend Module FileTypeScanners
             Dim extty As String = ""
             Dim targetfile As String = ""
             Dim targetZipFile As String = Path.GetFileNameWithoutExtension(tologpath)
-            Dim extension As String = Path.GetExtension(targetZipFile)
+            Dim extension As String = Path.GetExtension(targetZipFile).TrimStart(".").ToUpper
 
             sDebugPrint("process_gzip_native -> extracted zipped extension (4): " & extension)
 
@@ -301,7 +301,7 @@ Partial Friend Module FileTypeScanners
             Dim extty As String = ""
             Dim targetfile As String = ""
             Dim targetZipFile As String = Path.GetFileNameWithoutExtension(tologpath)
-            Dim extension As String = Path.GetExtension(targetZipFile)
+            Dim extension As String = Path.GetExtension(targetZipFile).TrimStart(".").ToUpper
 
             sDebugPrint("process_gzip_archive -> extracted zipped extension (4): " & extension)
 

@@ -67,7 +67,7 @@ Partial Module FileTypeScanners
 
             Dim scratchFile As String = ""
             Dim fName As String = IO.Path.GetFileNameWithoutExtension(tologpath)    ' trimming, because the path never changes, the name does
-            Dim fExt As String = IO.Path.GetExtension(fName)
+            Dim fExt As String = IO.Path.GetExtension(fName).TrimStart("."c).ToUpper()
             sDebugPrint("process_bzip_archive -> extracted zipped extension (4): " & fExt)
 
             If attachment Then

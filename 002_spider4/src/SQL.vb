@@ -1050,6 +1050,9 @@ Module [SQL]
         Debug.Print("GETCONFIG POINT 13")
 
         sqlr.Close()
+        For Each p As searchPatternDesc In searchPatternHolder.List
+            p.DB_ROW_ID = GetPatternIDByName(p.patternName)
+        Next
         q.Dispose()
 
         Debug.WriteLine("Good to go.")
@@ -1454,6 +1457,8 @@ Module [SQL]
             Return openstate(temppath, Nothing)
         Else
             SpiderScanProvenance = ScanProvenance.NewlyCreated
+            loadedStateFile = False
+            loadedStateFileName = ""
             Return createstate(temppath, Nothing)
         End If
 
@@ -2071,6 +2076,7 @@ Module [SQL]
 
             Dim q As SQLiteCommand = cnn.CreateCommand
             Dim x As SQLiteCommand = cnn.CreateCommand
+            Dim m As SQLiteCommand = cnn.CreateCommand
 
             ' path is UNIQUE in files, so OR REPLACE deletes any existing row and inserts a new
             ' one. Every other column returns to its default: scanned 0, hitcount 0, SHA1 ''. The
@@ -2078,10 +2084,15 @@ Module [SQL]
             q.CommandText = "INSERT OR REPLACE INTO files (path, hit) VALUES (?,1)"
 
             x.CommandText = "DELETE FROM hits WHERE path = @PATH"
+            ' The file's old hitMatches rows, found by its rowid before the replace changes it.
+            m.CommandText = "DELETE FROM hitMatches WHERE fileID=@FILEID"
 
             Dim fileparm As SQLiteParameter = q.CreateParameter
             q.Parameters.Add(fileparm)
             For Each pstr As String In list
+                m.Parameters.Clear()
+                m.Parameters.AddWithValue("FILEID", getFileRowID(pstr))
+                m.ExecuteNonQuery()
                 fileparm.Value = pstr
                 q.ExecuteNonQuery()
                 x.Parameters.Clear()
@@ -2092,6 +2103,7 @@ Module [SQL]
             q.Dispose()
             Debug.Print("AddIncrementals POINT 5")
             x.Dispose()
+            m.Dispose()
 
         Catch ex As Exception
             If MyArgs(ArgOpts.debug) Then wLogDebug("Failed to set incrementals: " & ex.ToString)

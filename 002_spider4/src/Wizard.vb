@@ -26,8 +26,8 @@ Public Class Wizard
     ''' </summary>
     Private Sub Wizard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         OldConfig = GetConfigState()
-        hold_KeepExts = KeepExts
-        hold_SkipExts = SkipExts
+        hold_KeepExts = CType(KeepExts.Clone(), Hashtable)
+        hold_SkipExts = CType(SkipExts.Clone(), Hashtable)
         CurrentStep = 0
     End Sub
 

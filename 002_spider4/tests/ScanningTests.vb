@@ -26,25 +26,29 @@ Public Class ScanningTests
     Private ReadOnly oldContext As SynchronizationContext = SynchronizationContext.Current
     Private ReadOnly idle As New BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
 
-    ' Factory settings, silent, the scan key from a key file as with /E:.
     Public Sub New()
         Directory.CreateDirectory(data)
         Directory.CreateDirectory(Path.Combine(root, "home"))
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(root, "home"))
-        Module1.factory_config()
         Module1.MyArgs = New Module1.CommandLineOpts
         Dim key As String = Path.Combine(root, "scan.key")
         Assert.True(SQL.GenerateEntropyFile(key))
         Module1.MyArgs.SetPasswordPath(key)
-        Module1.SpiderRunOptions = Module1.RunOptions.Silent
-        Module1.EncryptScans = Module1.EncryptScanBy.customKeyfile
-        Module1.DecryptScans = Module1.EncryptScanBy.customKeyfile
-        Module1.SpiderShowOLEDBWarning = False
+        Factory()
         Module1.SpiderScanState = Module1.ScanState.First
         Module1.SpiderScanType = Module1.ScanType.FullScan
         Module1.loadedStateFile = False
         Module1.threadPause.Set()
         Module1.isScanPaused = False
+    End Sub
+
+    ' Factory settings, silent, the scan key from a key file as with /E:.
+    Private Shared Sub Factory()
+        Module1.factory_config()
+        Module1.SpiderRunOptions = Module1.RunOptions.Silent
+        Module1.EncryptScans = Module1.EncryptScanBy.customKeyfile
+        Module1.DecryptScans = Module1.EncryptScanBy.customKeyfile
+        Module1.SpiderShowOLEDBWarning = False
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -147,6 +151,8 @@ Public Class ScanningTests
     End Function
 
     Private Shared Function Make(kind As String, dir As String) As String
+        ' The numbers split over runs, so only the docx reader joins them.
+        Dim split() As Byte = Zip("word/document.xml", "<document><body><p><r><t>SSN 219-45-</t></r><r><t>6789</t></r></p><p><r><t>Card 4111 1111 </t></r><r><t>1111 1111</t></r></p></body></document>")
         Dim files As New Dictionary(Of String, Object) From {
             {"notes.txt", TEXT},
             {"letter.docx", Zip("[Content_Types].xml", "<Types/>", "word/document.xml", "<document><body><p><r><t>SSN " & SSN & "</t></r></p><p><r><t>Card " & CCN & "</t></r></p></body></document>")},
@@ -160,6 +166,8 @@ Public Class ScanningTests
             {"bundle.zip", Zip("inner/notes.txt", TEXT)},
             {"bundle.tar.gz", TarGz("notes.txt", TEXT)},
             {"notes.txt.bz2", Packed(Function(m) New BZip2OutputStream(m), Sub(s) Put(s, TEXT))},
+            {"report.docx.gz", Packed(Function(m) New GZipOutputStream(m), Sub(s) s.Write(split, 0, split.Length))},
+            {"report.docx.bz2", Packed(Function(m) New BZip2OutputStream(m), Sub(s) s.Write(split, 0, split.Length))},
             {"staff.dbf", Dbf("SSN " & SSN, "Card " & CCN)},
             {"inbox.mbx", Mbox("SSN " & SSN, "Card " & CCN)},
             {"outlook.pst", "<mailstore><folder name=""Inbox""><message subject=""Payroll""><body>SSN " & SSN & " Card " & CCN & "</body></message></folder></mailstore>"},
@@ -214,6 +222,8 @@ Public Class ScanningTests
     <InlineData("bundle.zip", "<zfile>inner/notes.txt</zfile>")>
     <InlineData("bundle.tar.gz", "<zfile>notes.txt</zfile>")>
     <InlineData("notes.txt.bz2", "<zfile>notes.txt</zfile>")>
+    <InlineData("report.docx.gz", "<zfile>report.docx</zfile>")>
+    <InlineData("report.docx.bz2", "<zfile>report.docx</zfile>")>
     <InlineData("staff.dbf", "")>
     <InlineData("inbox.mbx", "<email>Payroll</email><attch>card.txt</attch>")>
     <InlineData("outlook.pst", "<foldr>Inbox</foldr><email>Payroll")>
@@ -340,6 +350,10 @@ Public Class ScanningTests
             Assert.Equal(3L, Scanned())
             Assert.Equal(4, Rows("SELECT path FROM hits").Count)
             Assert.Equal(Module1.ScanState.Completed, Module1.SpiderScanState)
+            ' One state row for the run: its start, its end and its final state.
+            Dim state() As String = Rows("SELECT lastscan, endscan, scanstate FROM state").Single.Split("|"c)
+            Assert.True(Date.Parse(state(0)) > Date.MinValue And Date.Parse(state(1)) >= Date.Parse(state(0)))
+            Assert.Equal(CInt(Module1.ScanState.Completed).ToString, state(2))
             Assert.True(main.btn_SaveScan.Enabled)
         End Using
     End Sub
@@ -418,13 +432,19 @@ Public Class ScanningTests
             Next
             Assert.Empty(Rows("SELECT path FROM files WHERE path=@p", gone))
             Assert.Equal(3L, Scanned())
+            ' One match row for each hit, none left from the old ones.
+            Assert.Equal(Rows("SELECT rowid FROM hits ORDER BY rowid"), Rows("SELECT hit_row_id FROM hitMatches ORDER BY hit_row_id"))
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ScanAssistantFinishSetsThePatternsFolderAndFileTypesAndRunsTheScan()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub ScanAssistantFinishSetsThePatternsFolderAndFileTypesAndRunsTheScan(scanAll As Boolean)
         Dim txt As String = Make("notes.txt", data)
-        Make("scan.pdf", data)
+        Dim pdf As String = Make("scan.pdf", data)
+        ' .jpg is on the factory skip list.
+        Write("photo.jpg", TEXT)
         Dim configured As Boolean = False
         Using main As Form1 = NewMain(), t As System.Windows.Forms.Timer = Answer(
             Sub(f)
@@ -439,6 +459,7 @@ Public Class ScanningTests
                     w.scan_other_startdir.Checked = True
                     w.new_startdir.Text = data
                     w.file_type_office.Checked = True
+                    w.radio_ScanAll.Checked = scanAll
                     w.radio_Encrypt_CustomKeyfile.Checked = True
                 End If
                 ClickNext(w)
@@ -447,9 +468,35 @@ Public Class ScanningTests
             WaitForScanEnd(main)
             Assert.Equal(2, Module1.searchPatternHolder.List.Count)
             Assert.Equal(data, Module1.StartDir)
-            ' Office files are kept, PDFs are not.
-            Assert.Equal({txt}, Rows("SELECT path FROM files"))
+            ' Office files are kept, PDFs are not; all types but the skipped ones when all are scanned.
+            Assert.Equal(If(scanAll, {txt, pdf}, {txt}), Rows("SELECT path FROM files ORDER BY path"))
             Assert.Equal({CCN, SSN}, Rows("SELECT hitstring FROM hits WHERE path=@p ORDER BY hitstring DESC", txt))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoadedScanCanBeClosedItsNewHitsNameTheirPatternsAndANewScanAfterItIsAWorkingOne()
+        NewScan()
+        Dim loaded As String = Path.Combine(root, "scan.ss3")
+        Module1.cnn.Close()
+        ' A new session: the patterns as the settings give them.
+        Factory()
+        Using main As Form1 = NewMain()
+            main.PrevScan(loaded)
+            Assert.True(main.button_CloseScan.Enabled And main.CloseScanToolStripMenuItem.Enabled)
+            FileTypeScanners.Delegate_File_Ext(Make("notes.txt", data), idle, Nothing)
+            Assert.Equal(2, Rows("SELECT pattern_row_id FROM hitMatches WHERE pattern_row_id IN (SELECT rowid FROM pattern)").Count)
+            Module1.closingState()
+            Assert.True(File.Exists(loaded))
+
+            ' A new scan is a working one again: closed (silently) it is wiped, not left behind.
+            Module1.StartDir = data
+            main.toolstrip_run.PerformClick()
+            WaitForScanEnd(main)
+            Dim working As String = Module1.StateFileName
+            Assert.NotEqual(loaded, working)
+            Module1.closingState()
+            Assert.False(File.Exists(working))
         End Using
     End Sub
 
