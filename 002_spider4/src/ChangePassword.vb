@@ -86,14 +86,14 @@ Public Class ChangePassword
                         Exit Sub
                     End If
                 End If
-                cnnFP.ChangePassword(newKey)
+                SQL.RekeyDatabase(cnnFP, newKey)
                 If reopened Then cnnFP.Close()
             Else
                 If cnn Is Nothing OrElse cnn.State <> ConnectionState.Open Then
                     MsgBox("No scan database is open.", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
                     Exit Sub
                 End If
-                cnn.ChangePassword(newKey)
+                SQL.RekeyDatabase(cnn, newKey)
                 ' Save Scan As reopens the scan with the key SQL keeps, so it must be the new one.
                 SQL.entropy = newKey
             End If

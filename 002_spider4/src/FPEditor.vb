@@ -469,8 +469,8 @@ Public Class FPEditor
         Me.Cursor = Cursors.WaitCursor
 
         Debug.Print("About to grab keys")
-        ' Only false-positive paths are passed to AddGlobalFP here; the must-keep tables are not
-        ' iterated. IsFP matches paths by the glob, and an empty glob would match every file.
+        ' False-positive paths go to AddGlobalFP and must-keep paths to AddMustKeep. IsFP matches
+        ' paths by the glob, and an empty glob would match every file.
         Dim lKeys As ICollection = FPPaths.Keys
         Debug.Print("About to enter key loop")
         For Each key As String In lKeys
@@ -478,6 +478,9 @@ Public Class FPEditor
             Debug.Print("   iteration = " & key)
             AddGlobalFP(key, path2glob(key), FPSHA1(key), FPObserved(key))
 
+        Next
+        For Each key As String In MKPaths.Keys
+            AddMustKeep(key, path2glob(key), MKSHA1(key))
         Next
         loadedFP = destfilename
         labelFPdb()
@@ -1109,6 +1112,8 @@ Public Class FPEditor
 
             Dim TempConn As SQLiteConnection
             Dim dbfilename As String = entropy_file
+            ' With no /E: keyfile, the key the program's scans use by default.
+            If String.IsNullOrEmpty(dbfilename) Then dbfilename = getDefaultEntropy()
 
             Try
                 ' The source is opened with the password derived from entropy_file. A file
@@ -1220,6 +1225,9 @@ Public Class FPEditor
             ' Unlike Save As, this save passes path2glob(key) as the glob for each path.
             AddGlobalFP(key, path2glob(key), FPSHA1(key), FPObserved(key))
 
+        Next
+        For Each key As String In MKPaths.Keys
+            AddMustKeep(key, path2glob(key), MKSHA1(key))
         Next
         Me.Cursor = Cursors.Default
         cnnFP.Close()

@@ -440,7 +440,7 @@ Partial Public Class Preferences
                         Case EncryptScanBy.customKeyfile
                             holdPasswordStr = SQL.GenerateDBPassword(txt_FPdb_AnotherKeyFilePath.Text)
                     End Select
-                    cnnFP.ChangePassword(holdPasswordStr)
+                    SQL.RekeyDatabase(cnnFP, holdPasswordStr)
 
 
                 End If

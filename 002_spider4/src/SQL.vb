@@ -205,8 +205,8 @@ Module [SQL]
                 tmpcnn = New SQLiteConnection("Data Source=" & pPath)
                 sDebugPrint("Save Scan As -> Re-establish connection to new database -> SQLiteConnection established")
                 ' The password must be set before Open for SQLite to use it as the key for this
-                ' file. With overrideNoPW no key is set at all.
-                If Not overrideNoPW Then tmpcnn.SetPassword(entropy)
+                ' file. With overrideNoPW no key is set, unless the scan has been given one since.
+                If Not overrideNoPW OrElse Not String.IsNullOrEmpty(entropy) Then tmpcnn.SetPassword(entropy)
                 sDebugPrint("Save Scan As -> Re-establish connection to new database -> about to cnn.Open")
                 tmpcnn.Open()
                 ' The key is checked only when the file is first read, so a wrong key fails here.
@@ -3140,5 +3140,44 @@ Module [SQL]
         End Function
 
     End Class
+
+    ''' <summary>
+    ''' This gives the database open on con the key newKey. SQLCipher's rekey leaves a file that has
+    ''' no key yet unencrypted and reports no error, so such a file is copied into a keyed one
+    ''' (sqlcipher_export), which takes its place; con is then reopened on it with newKey. A file
+    ''' that already has a key is re-keyed in place.
+    ''' </summary>
+    Public Sub RekeyDatabase(ByVal con As SQLiteConnection, ByVal newKey As String)
+        Dim dbPath As String = con.FileName
+        Dim head(15) As Byte
+        Using fs As New FileStream(dbPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            fs.Read(head, 0, head.Length)
+        End Using
+        ' An unencrypted SQLite file begins with this header; a keyed one does not.
+        If Encoding.ASCII.GetString(head) <> "SQLite format 3" & vbNullChar Then
+            con.ChangePassword(newKey)
+            Return
+        End If
+
+        Dim keyedPath As String = dbPath & ".keyed"
+        Dim q As SQLiteCommand = con.CreateCommand
+        q.CommandText = "ATTACH DATABASE @PATH AS encrypted KEY @KEY"
+        q.Parameters.AddWithValue("PATH", keyedPath)
+        q.Parameters.AddWithValue("KEY", newKey)
+        q.ExecuteNonQuery()
+        q.Parameters.Clear()
+        q.CommandText = "SELECT sqlcipher_export('encrypted')"
+        q.ExecuteNonQuery()
+        q.CommandText = "DETACH DATABASE encrypted"
+        q.ExecuteNonQuery()
+        q.Dispose()
+        con.Close()
+        ' The unencrypted file is overwritten before it is deleted, as the program does with
+        ' other files it replaces.
+        Module2.wipe(dbPath, WipeTarget.File, WipeMethod.Overwrite_with_nulls, WipeWhenDone.Delete, True)
+        File.Move(keyedPath, dbPath)
+        con.SetPassword(newKey)
+        con.Open()
+    End Sub
 
 End Module

@@ -37,6 +37,7 @@ Public Class ScanDatabaseTests
         Module1.MyArgs = New Module1.CommandLineOpts
         Module1.SpiderCopyScanDB = False
         Module1.loadedStateFile = False
+        Module1.overrideNoPW = False
         Module1.factory_config()
         Try
             Directory.Delete(dir, True)
@@ -64,6 +65,40 @@ Public Class ScanDatabaseTests
         Module1.cnn.Close()
         Module2.wipe(src, Module2.WipeTarget.File, Module2.WipeMethod.DoD_7Pass, Module2.WipeWhenDone.Delete, True)
         Return SQL.reconnectstate(dest)
+    End Function
+
+    ' Answers the dialogs the program opens modally: a file chooser gets file, a list of rows is
+    ' checked, a message is recorded in seen and answered Yes or OK.
+    Private Shared Function Answer(file As String, seen As List(Of String)) As System.Windows.Forms.Timer
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If Not f.Modal Or Not f.Visible Then Continue For
+                                   Dim fields As IEnumerable(Of Object) = From fi In f.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance) Select fi.GetValue(f)
+                                   Dim chooser As FileDialog = fields.OfType(Of FileDialog).FirstOrDefault
+                                   If chooser IsNot Nothing Then
+                                       CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(chooser), ComboBox).Text = file
+                                       AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                       Continue For
+                                   End If
+                                   seen.Add(String.Join(" ", fields.OfType(Of String)))
+                                   Dim list As PopUpViewCheckDialog = TryCast(f, PopUpViewCheckDialog)
+                                   If list IsNot Nothing Then
+                                       For Each item As ListViewItem In list.listView_Rows.Items
+                                           item.Checked = True
+                                       Next
+                                   End If
+                                   Dim buttons As List(Of Button) = AllControls(f).OfType(Of Button).Where(Function(b) b.Visible).ToList
+                                   Dim pick As Button = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" Or b.Text = "OK" Or b.Name = "OK_Button")
+                                   If pick Is Nothing Then f.Close() Else pick.PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
 
     <Fact>
@@ -199,5 +234,105 @@ Public Class ScanDatabaseTests
         ' Another keyfile reads no list from it.
         Module1.defaultFPdbKeyFilePath = keyA
         Assert.Equal(0, SQL.GetFPCount(SQL.createFPhandle(fpdb)))
+    End Sub
+
+    ' A plain Global Ignore list given a keyfile in its editor, and a scan made with /unencrypted
+    ' given a password: each file then opens with the new key only, also after a restart.
+    <Fact>
+    Public Sub ChangedKeyEncryptsAPlainGlobalIgnoreListAndAnUnencryptedScan()
+        Dim ignored As String = Path.Combine(dir, "ignored.txt")
+        File.WriteAllText(ignored, "SSN 219-45-6789")
+        Dim cfg As String = Path.Combine(dir, "current.xml")
+        Module1.MyArgs.SetArgOpt(Module1.ArgOpts.XMLconfig)
+        Module1.MyArgs.SetXMLConfigPath(cfg)
+        Module1.GlobalIgnoreCompareBy = Module1.WhiteListCompare.PathOnly
+        Module1.EncryptFPdb = Module1.EncryptScanBy.BLAH
+        Dim fpdb As String = Path.Combine(dir, "ignore.ssfp")
+        Module1.cnnFP = SQL.createFPhandle(fpdb)
+        Assert.True(SQL.AddGlobalFP(ignored, PathUtil.path2glob(ignored), LogHandler.FileSHA1(ignored)))
+        Using editor As New FPEditor
+            editor.Show()
+            Using form As New ChangePassword
+                form.txt_Keyfile.Text = keyB
+                Invoke(form, "OK_Button_Click")
+            End Using
+            editor.Hide()
+        End Using
+        Assert.NotEqual("SQLite format 3", Text.Encoding.ASCII.GetString(File.ReadAllBytes(fpdb), 0, 15))
+
+        Module1.factory_config()
+        Module1.read_XML_config(cfg)
+        Module1.SpiderRunOptions = Module1.RunOptions.Silent
+        Module1.cnnFP = SQL.createFPhandle(fpdb)
+        Assert.Equal(1, SQL.GetFPCount(Module1.cnnFP))
+        Assert.False(Module1.IsAcceptableFile(ignored, Nothing))
+        Module1.defaultFPdbKeyFilePath = keyA
+        Assert.Equal(0, SQL.GetFPCount(SQL.createFPhandle(fpdb)))
+        Module1.EncryptFPdb = Module1.EncryptScanBy.BLAH
+        Assert.Equal(0, SQL.GetFPCount(SQL.createFPhandle(fpdb)))
+
+        Module1.overrideNoPW = True
+        Module1.SpiderRunOptions = Module1.RunOptions.cleared
+        Dim scan As String
+        Using t As System.Windows.Forms.Timer = Answer("", New List(Of String))
+            scan = NewScan("plain.ss3")
+        End Using
+        Module1.SpiderRunOptions = Module1.RunOptions.Silent
+        Using form As New ChangePassword
+            form.txt_NewPassword.Text = "s3cret pass"
+            form.txt_ConfirmPassword.Text = "s3cret pass"
+            Invoke(form, "OK_Button_Click")
+        End Using
+        ' Save As in the same run reconnects with the new password.
+        Dim dest As String = Path.Combine(dir, "keyed.ss3")
+        Dim saved As SQLiteConnection = SaveAs(scan, dest)
+        Assert.NotNull(saved)
+        saved.Close()
+        Assert.NotEqual("SQLite format 3", Text.Encoding.ASCII.GetString(File.ReadAllBytes(dest), 0, 15))
+        Dim withPassword As SQLiteConnection = SQL.openstate(dest, Nothing, "s3cret pass")
+        Assert.NotNull(withPassword)
+        withPassword.Close()
+        Assert.Null(SQL.openstate(dest, Nothing))
+    End Sub
+
+    ' The editor imports the false positives of a scan keyed the default way (no /E:), refuses a
+    ' scan keyed otherwise, and Save writes the Must-Keep entries back with the false positives.
+    <Fact>
+    Public Sub EditorImportsFromADefaultScanAndSaveKeepsMustKeepEntries()
+        Dim more As String = Path.Combine(dir, "more.txt")
+        Dim keep As String = Path.Combine(dir, "keep.txt")
+        Dim marked As String = Path.Combine(dir, "marked.txt")
+        Module1.EncryptFPdb = Module1.EncryptScanBy.BLAH
+        Dim fpdb As String = Path.Combine(dir, "ignore.ssfp")
+        Module1.cnnFP = SQL.createFPhandle(fpdb)
+        Assert.True(SQL.AddGlobalFP(more, PathUtil.path2glob(more), "AA"))
+        SQL.AddMustKeep(keep, PathUtil.path2glob(keep), "BB")
+        Module1.EncryptScans = Module1.EncryptScanBy.defaultKeyfile
+        Module1.defaultKeyFilePath = keyA
+        Dim scan As String = NewScan("default.ss3")
+        Assert.True(SQL.AddFP(marked, PathUtil.path2glob(marked), "CC"))
+        Module1.cnn.Close()
+
+        Dim seen As New List(Of String)
+        Using editor As New FPEditor
+            editor.Show()
+            Using t As System.Windows.Forms.Timer = Answer(scan, seen)
+                Module1.defaultKeyFilePath = keyB
+                Invoke(editor, "OtherScanOrFPDBToolStripMenuItem_Click")
+                Assert.Contains(seen, Function(m) m.Contains("Unable to open database."))
+                Module1.defaultKeyFilePath = keyA
+                Invoke(editor, "OtherScanOrFPDBToolStripMenuItem_Click")
+                Invoke(editor, "SaveCurrentToolStripMenuItem_Click")
+            End Using
+            editor.Hide()
+        End Using
+
+        Dim rows As New List(Of String)
+        Using r As SQLiteDataReader = New SQLiteCommand("SELECT type, path FROM FP ORDER BY path", SQL.createFPhandle(fpdb)).ExecuteReader()
+            While r.Read()
+                rows.Add(r.GetInt32(0) & " " & r.GetString(1))
+            End While
+        End Using
+        Assert.Equal({CInt(Module1.HitType.mustkeep) & " " & keep.ToLower, CInt(Module1.HitType.FP) & " " & marked.ToLower, CInt(Module1.HitType.FP) & " " & more.ToLower}, rows)
     End Sub
 End Class
