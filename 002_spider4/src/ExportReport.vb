@@ -193,12 +193,19 @@ Public Class ExportReport
             If currentState = "" Then
                 RadioButton1.Enabled = False
                 RadioButton2.Checked = True
+                ' Saved results already entered, as when coming back to this step, are checked again.
+                source_file_select_TextChanged(sender, e)
             Else
                 RadioButton1.Enabled = True
                 RadioButton1.Checked = True
                 RadioButton2.Checked = False
+                ' Already checked, RadioButton1 raises no CheckedChanged.
+                ReportWizard.NextButtonEnabled = True
             End If
         End If
+
+        ' An output file already entered, as when coming back to this step, enables Next.
+        If ReportWizard.CurrentStepIndex = 3 And dest_file_select.Text <> "" Then dest_file_select_TextChanged(sender, e)
 
         If ReportWizard.CurrentStepIndex = 4 Then
 

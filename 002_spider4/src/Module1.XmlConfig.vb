@@ -220,7 +220,7 @@ Partial Public Module Module1
         BasicAuthUser = ""
         BasicAuthPassword = ""
         Loghost = ""
-        Facility = ""
+        Facility = "local0"
 
         Match_Time = New FileTimeMatch(Date.MinValue, Date.MinValue, DateMatch.cleared)
 

@@ -393,7 +393,7 @@ Partial Public Class Preferences
                 thisTestPassed = True
                 Dim thisRegexList As ArrayList = CType(grp_Unified_Regex.Tag, ArrayList)
                 For Each eachRegexEntry As RegexEntry In thisRegexList
-                    sDebugPrint("Preferences -> Pattern Test -> System Pattern -> Regex: " & eachRegexEntry.RegValue)
+                    sDebugPrint("Preferences -> Pattern Test -> System Pattern -> Regex: " & eachRegexEntry.RegString)
                     Dim thisSystemRegexMatch As Match = SystemPatternTools.getSystemRegexMatch(eachRegexEntry, txt_Unified_TestString.Text)
                     ' And rather than AndAlso, so every entry is still matched and logged after
                     ' one fails.
@@ -457,6 +457,8 @@ Partial Public Class Preferences
         If listView_UnifiedPatternList.Enabled Then
             'only try to parse the Tag when one item is selected
             If listView_UnifiedPatternList.SelectedItems.Count <> 1 Then
+                ' A message box shown while a pattern is edited or made re-enables the list too.
+                If RE_EDIT = editState.EDIT Or RE_EDIT = editState.NEWENTRY Then Exit Sub
                 cmd_Unified_EditPattern.Enabled = False
                 cmd_Unified_DeletePattern.Enabled = False
                 Exit Sub

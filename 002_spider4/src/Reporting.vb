@@ -377,7 +377,10 @@ Module Reporting
                             remediation = remediation.Trim(CChar(My.Resources.HitsDelimiter))
                             'first, pack the record up,
                             'then handle problems. 
+                            ' The entry names the scan open in the program as the current one.
+                            cnn = openScan
                             csvline = craft_csv_entry(hitfile, MatchString, host_str, user_str, scan.ToString, RecordIndex, SpiderLogAttributes, StateToRead, scanState, remediation)
+                            cnn = StateToRead
                             sw.WriteLine(csvline)
                             hitcommand.Dispose()
                         Next
@@ -614,9 +617,12 @@ Module Reporting
                             ' rowid, 4 observed, 5 cue, 6 context. Editing the SELECT means these
                             ' reads must be changed to match.
                             cue = reader.Item(5)
-                            context = reader.Item(6)
+                            context = Replace(reader.Item(6), reader.Item(1), Redact(reader.Item(1)))
                             observed = reader.Item(4)
+                            ' The entry names the scan open in the program as the current one.
+                            cnn = openScan
                             csvline = craft_hit_csv_entry(hitfile, fileread, cue, context, observed, hitstring, host_str, user_str, scan.ToString, RecordIndex, SpiderLogAttributes, StateToRead, scanState, remediation)
+                            cnn = StateToRead
                             sw.WriteLine(csvline)
                         End While
                         ' The reader is closed before the command is disposed and before the

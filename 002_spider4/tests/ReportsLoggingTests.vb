@@ -106,6 +106,9 @@ Public Class ReportsLoggingTests
             wiz.source_file_select.Text = db
             ClickNext(wiz.ReportWizard)
             wiz.dest_file_select.Text = outFile
+            ' Back from the output page and on again: both pages keep their values and Next.
+            ClickNext(wiz.ReportWizard, "< Back")
+            ClickNext(wiz.ReportWizard)
             ClickNext(wiz.ReportWizard)
             If kind = ReportType.Activity Then
                 Assert.Equal(5, wiz.ReportWizard.CurrentStepIndex)
@@ -157,7 +160,7 @@ Public Class ReportsLoggingTests
         Assert.Equal("No action taken", row(Array.IndexOf(header, "ACTION_TAKEN")))
         Assert.Equal(LogHandler.FileSHA1(a), row(Array.IndexOf(header, "SHA1")))
         Assert.Equal("""Social Security Number (US)""", row(Array.IndexOf(header, "REGEX")))
-        If kind = ReportType.HitReport Then Assert.Equal("ssn 219-45-6789 here", row(Array.IndexOf(header, "CONTEXT")))
+        If kind = ReportType.HitReport Then Assert.Equal("ssn XXXXXXXXXXX here", row(Array.IndexOf(header, "CONTEXT")))
     End Sub
 
     <Fact>
@@ -178,6 +181,21 @@ Public Class ReportsLoggingTests
         Assert.Equal("1", row(Array.IndexOf(header, "TOTAL MATCHES")))
         Assert.Equal("""Social Security Number (US)""", row(Array.IndexOf(header, "REGEX")))
         Assert.Null(cnn)
+    End Sub
+
+    <Theory>
+    <InlineData(ReportType.Scan)>
+    <InlineData(ReportType.HitReport)>
+    Public Sub ReportOverASavedAndTheOpenScanLabelsOnlyTheOpenOneCurrent(kind As ReportType)
+        Dim saved As String = MakeScan(TempDir())
+        Dim d As String = TempDir()
+        ReportSourceFiles.Clear()
+        ReportSourceFiles.AddRange({saved, MakeScan(d)})
+        ReportOutputFile = Path.Combine(d, "two.csv")
+        SpiderLogAttributes = LogMask.attrPath
+        If kind = ReportType.Scan Then Reporting.GenerateScanReport() Else Reporting.GenerateHitReport()
+        Assert.Equal({"""" & saved & """", """[Current Scan]"""},
+                     File.ReadAllLines(ReportOutputFile).Skip(1).Select(Function(l) LogHandler.ParseCSV(l)(0)).Distinct().ToArray())
     End Sub
 
     <Fact>
@@ -251,6 +269,22 @@ Public Class ReportsLoggingTests
             Assert.Equal({head & "filename,""" & a & """", head & "hash," & LogHandler.FileSHA1(a), head & "filesize,0", head & "scanlength,00:00:01",
                           head & "hit0,matchtype,Social Security Number (US)", head & "hit0,loc,""line 1""",
                           head & "hit0,context,""ssn <<?HITSTRID:1?>> here"""}, lines.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SyslogWithTheFactoryFacilityIsChosenInPreferencesAndSendsTheScanStart()
+        MakeScan(TempDir())
+        SpiderLogOptions = LogOptions.LogSyslog
+        Loghost = "127.0.0.1"
+        LogHandler.scanID = "5CA1"
+        Using prefs As New Preferences
+            prefs.Show()
+            Assert.Equal("local0", prefs.log_facility_box.SelectedItem)
+        End Using
+        Using listener As UdpClient = Listen()
+            LogHandler.remote_send(MessageType.system, "", "system, AlmeNia Scan Started")
+            Assert.Equal({"<133>," & Dns.GetHostName.ToLower & ",spider,5CA1,SYSTEM,system, AlmeNia Scan Started"}, Received(listener).ToArray())
         End Using
     End Sub
 

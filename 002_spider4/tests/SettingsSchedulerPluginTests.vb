@@ -91,6 +91,30 @@ Public Class SettingsSchedulerPluginTests
     End Sub
 
     <Fact>
+    Public Sub PatternsTabTestsABuiltInRegexAndANewPatternGetsItsNameAfterTheMessage()
+        Using prefs As New Preferences
+            prefs.Show()
+            prefs.conf_main_tab.SelectedTab = prefs.regex_tab
+            Dim list As ListView = prefs.listView_UnifiedPatternList
+            list.SelectedItems.Clear()
+            list.Items.Cast(Of ListViewItem).First(Function(i) CType(i.Tag, Module1.searchPatternDesc).patternName = "SYSPAT_SSN").Selected = True
+            prefs.txt_Unified_TestString.Text = "ssn 219-45-6789 here"
+            prefs.cmd_Unified_Test_Regex.PerformClick()
+            Assert.Equal("PASS", prefs.lbl_Unified_TestResults_Regex.Text)
+            ' A new pattern saved without a name: the message, then the name typed and saved.
+            prefs.cmd_Unified_NewPattern.PerformClick()
+            prefs.txt_Unified_Regex.Text = "B-\d{4}"
+            Using answer As Timer = AnswerMessageBoxes()
+                prefs.cmd_Unified_EditPattern.PerformClick()
+            End Using
+            Assert.True(prefs.cmd_Unified_EditPattern.Enabled And prefs.cmd_Unified_DeletePattern.Enabled)
+            prefs.txt_Unified_PatternName.Text = "Badge"
+            prefs.cmd_Unified_EditPattern.PerformClick()
+            Assert.Contains(list.Items.Cast(Of ListViewItem), Function(i) i.Text = "[Custom]: Badge")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScheduledTaskRunsAnUnattendedIncrementalScanWithTheChosenSettings()
         ' The schtasks stand-in is built beside the program and records what it is given beside itself.
         Dim here As String = AppDomain.CurrentDomain.BaseDirectory
