@@ -3153,8 +3153,9 @@ Module [SQL]
         Using fs As New FileStream(dbPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             fs.Read(head, 0, head.Length)
         End Using
-        ' An unencrypted SQLite file begins with this header; a keyed one does not.
-        If Encoding.ASCII.GetString(head) <> "SQLite format 3" & vbNullChar Then
+        ' An unencrypted SQLite file begins with this header; a keyed one does not. A keyed file
+        ' that is to lose its key is exported into a plain copy the same way.
+        If Encoding.ASCII.GetString(head) <> "SQLite format 3" & vbNullChar And Not String.IsNullOrEmpty(newKey) Then
             con.ChangePassword(newKey)
             Return
         End If
@@ -3163,7 +3164,7 @@ Module [SQL]
         Dim q As SQLiteCommand = con.CreateCommand
         q.CommandText = "ATTACH DATABASE @PATH AS encrypted KEY @KEY"
         q.Parameters.AddWithValue("PATH", keyedPath)
-        q.Parameters.AddWithValue("KEY", newKey)
+        q.Parameters.AddWithValue("KEY", If(newKey, ""))
         q.ExecuteNonQuery()
         q.Parameters.Clear()
         q.CommandText = "SELECT sqlcipher_export('encrypted')"

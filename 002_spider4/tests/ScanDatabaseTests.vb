@@ -295,6 +295,35 @@ Public Class ScanDatabaseTests
         Assert.Null(SQL.openstate(dest, Nothing))
     End Sub
 
+    ' Preferences give a plain Global Ignore list the default keyfile, then take the key off
+    ' again: after each save and a restart it opens with the chosen key (or none) only.
+    <Fact>
+    Public Sub PreferencesEncryptAndDecryptTheGlobalIgnoreList()
+        Dim cfg As String = Path.Combine(dir, "current.xml")
+        Module1.MyArgs.SetArgOpt(Module1.ArgOpts.XMLconfig)
+        Module1.MyArgs.SetXMLConfigPath(cfg)
+        Module1.EncryptFPdb = Module1.EncryptScanBy.BLAH
+        Dim fpdb As String = Path.Combine(dir, "ignore.ssfp")
+        Module1.cnnFP = SQL.createFPhandle(fpdb)
+        Assert.True(SQL.AddGlobalFP(Path.Combine(dir, "x.txt"), PathUtil.path2glob(Path.Combine(dir, "x.txt")), "AA"))
+        For Each encrypt As Boolean In {True, False}
+            Using prefs As New Preferences
+                prefs.Show()
+                prefs.txt_DefaultKeyFileLocation.Text = keyB
+                prefs.radio_FPdb_DefaultKeyFile.Checked = encrypt
+                prefs.radio_FPdb_Nothing.Checked = Not encrypt
+                Using t As System.Windows.Forms.Timer = Answer("", New List(Of String))
+                    prefs.save_opts_button.PerformClick()
+                End Using
+            End Using
+            Assert.Equal(Not encrypt, "SQLite format 3" = Text.Encoding.ASCII.GetString(File.ReadAllBytes(fpdb), 0, 15))
+            Module1.factory_config()
+            Module1.read_XML_config(cfg)
+            Module1.cnnFP = SQL.createFPhandle(fpdb)
+            Assert.Equal(1, SQL.GetFPCount(Module1.cnnFP))
+        Next
+    End Sub
+
     ' The editor imports the false positives of a scan keyed the default way (no /E:), refuses a
     ' scan keyed otherwise, and Save writes the Must-Keep entries back with the false positives.
     <Fact>
