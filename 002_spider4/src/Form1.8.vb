@@ -420,11 +420,6 @@ Partial Public Class Form1
                 ' A full scan resets both counters and the stored SQL state before the panels are
                 ' emptied.
                 SQL.ClearState()
-                ' The run's own state row (start time), as SetConfig writes one for a new scan.
-                Dim q As SQLiteCommand = cnn.CreateCommand
-                q.CommandText = "INSERT INTO state (lastscan) VALUES (@LASTSCAN)"
-                q.Parameters.AddWithValue("LASTSCAN", DateTime.Now.ToString)
-                q.ExecuteNonQuery()
                 nowTime = Nothing
                 ViewPanelsEmpty()
 

@@ -2388,9 +2388,9 @@ Module [SQL]
         End If
     End Sub
     ''' <summary>
-    ''' This removes all scan results and the scan-local FP list, along with the state rows, so
-    ''' GetLastScan afterwards returns DateTime.MinValue. config, hostinfo, skip lists, patterns and
-    ''' comments are kept. Nothing here is wrapped in a Try.
+    ''' This removes all scan results and the scan-local FP list, along with the state rows, and
+    ''' writes the new run's state row with its start time, as SetConfig does for a new scan.
+    ''' config, hostinfo, skip lists, patterns and comments are kept. Nothing here is wrapped in a Try.
     ''' </summary>
     Public Sub ClearState()
         Dim q As SQLiteCommand
@@ -2406,6 +2406,9 @@ Module [SQL]
 
         q = cnn.CreateCommand
         q.CommandText = "DELETE FROM state;"
+        q.ExecuteNonQuery()
+        q.CommandText = "INSERT INTO state (lastscan) VALUES (@LASTSCAN)"
+        q.Parameters.AddWithValue("LASTSCAN", DateTime.Now.ToString)
         q.ExecuteNonQuery()
         q.Dispose()
 
