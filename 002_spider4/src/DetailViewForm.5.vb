@@ -98,15 +98,15 @@ Partial Public Class DetailViewForm
             Else
                 System.Diagnostics.Debug.Print("did NOT FIND passed filepath!")
                 specificFile = False
-                ' An empty file list makes Items(0) throw here.
-                listView_FileList.Items(0).Selected = True
+                ' With no active file nothing is selected and no hits are shown.
+                If listView_FileList.Items.Count > 0 Then listView_FileList.Items(0).Selected = True
                 loadFileResults(0, SQLMatchType.GT)
             End If
         Else
             System.Diagnostics.Debug.Print("no passed filepath!")
             System.Diagnostics.Debug.Print("items.count = " + listView_FileList.Items.Count.ToString)
-            ' An empty file list makes Items(0) throw here.
-            listView_FileList.Items(0).Selected = True
+            ' With no active file nothing is selected and no hits are shown.
+            If listView_FileList.Items.Count > 0 Then listView_FileList.Items(0).Selected = True
             loadFileResults(0, SQLMatchType.GT)
 
             System.Diagnostics.Debug.Print("selecteditems.count = " + listView_FileList.SelectedItems.Count.ToString)

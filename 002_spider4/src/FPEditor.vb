@@ -1116,10 +1116,11 @@ Public Class FPEditor
             If String.IsNullOrEmpty(dbfilename) Then dbfilename = getDefaultEntropy()
 
             Try
-                ' The source is opened with the password derived from entropy_file. A file
+                ' A file with no key (a Global Ignore list or a /unencrypted scan) is opened as
+                ' it is; any other with the password derived from entropy_file. A file
                 ' protected with another password fails here and nothing is imported.
                 TempConn = New SQLiteConnection("Data Source=" & sourcefilename)
-                TempConn.SetPassword(GenerateDBPassword(dbfilename))
+                If Not SQL.IsPlainDatabase(sourcefilename) Then TempConn.SetPassword(GenerateDBPassword(dbfilename))
                 TempConn.Open()
                 ' The key is checked only when the file is first read, so a wrong key fails here.
                 Call New SQLiteCommand("SELECT count(*) FROM sqlite_master", TempConn).ExecuteScalar()

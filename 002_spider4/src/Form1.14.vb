@@ -131,8 +131,9 @@ Partial Public Class Form1
                 button_NoticesDialog.Enabled = (iNotices > 0)
                 NoticesToolStripMenuItem.Enabled = (iNotices > 0)
 
-                button_DetailView.Enabled = True
-                DetailViewToolStripMenuItem.Enabled = True
+                ' As after Load Scan, List View needs results in the tree.
+                button_DetailView.Enabled = (resultsview.Nodes.Count > 0)
+                DetailViewToolStripMenuItem.Enabled = (resultsview.Nodes.Count > 0)
                 btn_SaveScan.Enabled = True
                 SaveScanToolStripMenuItem.Enabled = True
                 button_CloseScan.Enabled = True

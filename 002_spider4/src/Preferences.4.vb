@@ -391,11 +391,10 @@ Partial Public Class Preferences
         End If
 
 
-        ' The key choice is read from the radio buttons here, before grab_interface runs, because
-        ' grab_interface overwrites EncryptFPdb and defaultFPdbKeyFilePath with the same controls.
-        ' Compared after that call, the old and new values would always match and the database
-        ' would never be rekeyed.
-        If newFPdbKeyGen <> EncryptFPdb Then
+        ' The key choice is compared with the mode the window opened with, because grab_interface
+        ' (also run by Options > Export as XML) overwrites EncryptFPdb and defaultFPdbKeyFilePath
+        ' with the same controls, and the database would then never be rekeyed.
+        If newFPdbKeyGen <> InitialFPdbEncryptMode Then
             turnEncryptOnOff = True
         ElseIf (newFPdbKeyGen = EncryptScanBy.customKeyfile) And (defaultFPdbKeyFilePath <> txt_FPdb_AnotherKeyFilePath.Text) Then
             turnEncryptOnOff = True

@@ -374,8 +374,11 @@ Partial Public Class Preferences
         If rad_Unified_PatternType_CustomPattern.Checked = True Then
             'do regex
             sDebugPrint("Preferences -> Pattern Test -> Custom Pattern -> Regex: " & txt_Unified_Regex.Text)
-            ' A malformed regex throws ArgumentException here, because isValidRegex is only
-            ' checked when the pattern is saved.
+            ' A malformed regex gets the same message as on Save, and no result.
+            If Not isValidRegex(txt_Unified_Regex.Text) Then
+                MsgBox("Possible invalid regex. Please inspect your regex again to ensure it's well-formed.")
+                Exit Sub
+            End If
             Dim cPatternReMatch As Match = Regex.Match(txt_Unified_TestString.Text, txt_Unified_Regex.Text, RegexOptions.Compiled)
             If cPatternReMatch.Success Then
                 thisTestPassed = True

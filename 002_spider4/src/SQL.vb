@@ -3144,6 +3144,15 @@ Module [SQL]
 
     End Class
 
+    Public Function IsPlainDatabase(ByVal dbPath As String) As Boolean
+        Dim head(15) As Byte
+        Using fs As New FileStream(dbPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            fs.Read(head, 0, head.Length)
+        End Using
+        ' An unencrypted SQLite file begins with this header; a keyed one does not.
+        Return Encoding.ASCII.GetString(head) = "SQLite format 3" & vbNullChar
+    End Function
+
     ''' <summary>
     ''' This gives the database open on con the key newKey. SQLCipher's rekey leaves a file that has
     ''' no key yet unencrypted and reports no error, so such a file is copied into a keyed one
@@ -3152,13 +3161,8 @@ Module [SQL]
     ''' </summary>
     Public Sub RekeyDatabase(ByVal con As SQLiteConnection, ByVal newKey As String)
         Dim dbPath As String = con.FileName
-        Dim head(15) As Byte
-        Using fs As New FileStream(dbPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-            fs.Read(head, 0, head.Length)
-        End Using
-        ' An unencrypted SQLite file begins with this header; a keyed one does not. A keyed file
-        ' that is to lose its key is exported into a plain copy the same way.
-        If Encoding.ASCII.GetString(head) <> "SQLite format 3" & vbNullChar And Not String.IsNullOrEmpty(newKey) Then
+        ' A keyed file that is to lose its key is exported into a plain copy the same way.
+        If Not IsPlainDatabase(dbPath) And Not String.IsNullOrEmpty(newKey) Then
             con.ChangePassword(newKey)
             Return
         End If

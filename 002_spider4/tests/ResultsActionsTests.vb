@@ -425,12 +425,18 @@ Public Class ResultsActionsTests
         End Using
     End Sub
 
+    ' Every file marked false positive: the list view opens with no active file and no hits, and
+    ' its False Positives tab works as usual.
     <Fact>
     Public Sub ListViewFalsePositivesTabShowsTheHitsAndAddsToTheGlobalIgnoreList()
-        Highlight(FileNode("b.txt"))
-        main.MarkHighlightedToolStripMenuItem.PerformClick()
+        For Each node As TreeNode In main.resultsview.Nodes(0).Nodes.Cast(Of TreeNode).ToList
+            Highlight(node)
+            main.MarkHighlightedToolStripMenuItem.PerformClick()
+        Next
         Using view As New DetailViewForm(P("c.txt"))
             view.Show()
+            Assert.Equal(0, view.listView_FileList.Items.Count)
+            Assert.Empty(Hits(view))
             view.tabCtrl_FileView.SelectedIndex = 1
             ClickRow(view.listView_FalsePositive_Files, P("b.txt"))
             Assert.Equal({"412-77-3301"}, Hits(view))
@@ -438,7 +444,7 @@ Public Class ResultsActionsTests
             Assert.Equal(0, view.listView_FalsePositive_Files.SelectedItems.Count)
             Assert.Empty(Hits(view))
             view.lbl_FP_Select_All.PerformClick()
-            Assert.Equal(1, view.listView_FalsePositive_Files.SelectedItems.Count)
+            Assert.Equal(5, view.listView_FalsePositive_Files.SelectedItems.Count)
             view.button_AddToGlobalIgnore.PerformClick()
             Assert.Equal(1L, Count(Module1.cnnFP, "SELECT count(*) FROM FP WHERE path=@P AND SHA1<>''", P("b.txt")))
         End Using

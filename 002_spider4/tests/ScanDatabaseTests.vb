@@ -78,7 +78,7 @@ Public Class ScanDatabaseTests
                                    Dim chooser As FileDialog = fields.OfType(Of FileDialog).FirstOrDefault
                                    If chooser IsNot Nothing Then
                                        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(chooser), ComboBox).Text = file
-                                       AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                       AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open" Or b.Text.Replace("&", "") = "Save").PerformClick()
                                        Continue For
                                    End If
                                    seen.Add(String.Join(" ", fields.OfType(Of String)))
@@ -296,7 +296,8 @@ Public Class ScanDatabaseTests
     End Sub
 
     ' Preferences give a plain Global Ignore list the default keyfile, then take the key off
-    ' again: after each save and a restart it opens with the chosen key (or none) only.
+    ' again, each time after Options > Export as XML: after each save and a restart it opens
+    ' with the chosen key (or none) only.
     <Fact>
     Public Sub PreferencesEncryptAndDecryptTheGlobalIgnoreList()
         Dim cfg As String = Path.Combine(dir, "current.xml")
@@ -312,7 +313,8 @@ Public Class ScanDatabaseTests
                 prefs.txt_DefaultKeyFileLocation.Text = keyB
                 prefs.radio_FPdb_DefaultKeyFile.Checked = encrypt
                 prefs.radio_FPdb_Nothing.Checked = Not encrypt
-                Using t As System.Windows.Forms.Timer = Answer("", New List(Of String))
+                Using t As System.Windows.Forms.Timer = Answer(Path.Combine(dir, encrypt & ".xml"), New List(Of String))
+                    Invoke(prefs, "dump_xml_Click")
                     prefs.save_opts_button.PerformClick()
                 End Using
             End Using
@@ -324,14 +326,20 @@ Public Class ScanDatabaseTests
         Next
     End Sub
 
-    ' The editor imports the false positives of a scan keyed the default way (no /E:), refuses a
-    ' scan keyed otherwise, and Save writes the Must-Keep entries back with the false positives.
+    ' The editor imports the false positives of a scan keyed the default way (no /E:) and of a
+    ' Global Ignore list with no key, refuses a scan keyed otherwise, and Save writes the
+    ' Must-Keep entries back with the false positives.
     <Fact>
     Public Sub EditorImportsFromADefaultScanAndSaveKeepsMustKeepEntries()
         Dim more As String = Path.Combine(dir, "more.txt")
         Dim keep As String = Path.Combine(dir, "keep.txt")
         Dim marked As String = Path.Combine(dir, "marked.txt")
+        Dim other As String = Path.Combine(dir, "other.ssfp")
+        Dim extra As String = Path.Combine(dir, "extra.txt")
         Module1.EncryptFPdb = Module1.EncryptScanBy.BLAH
+        Module1.cnnFP = SQL.createFPhandle(other)
+        Assert.True(SQL.AddGlobalFP(extra, PathUtil.path2glob(extra), "DD"))
+        Module1.cnnFP.Close()
         Dim fpdb As String = Path.Combine(dir, "ignore.ssfp")
         Module1.cnnFP = SQL.createFPhandle(fpdb)
         Assert.True(SQL.AddGlobalFP(more, PathUtil.path2glob(more), "AA"))
@@ -351,6 +359,9 @@ Public Class ScanDatabaseTests
                 Assert.Contains(seen, Function(m) m.Contains("Unable to open database."))
                 Module1.defaultKeyFilePath = keyA
                 Invoke(editor, "OtherScanOrFPDBToolStripMenuItem_Click")
+            End Using
+            Using t As System.Windows.Forms.Timer = Answer(other, seen)
+                Invoke(editor, "OtherScanOrFPDBToolStripMenuItem_Click")
                 Invoke(editor, "SaveCurrentToolStripMenuItem_Click")
             End Using
             editor.Hide()
@@ -362,6 +373,6 @@ Public Class ScanDatabaseTests
                 rows.Add(r.GetInt32(0) & " " & r.GetString(1))
             End While
         End Using
-        Assert.Equal({CInt(Module1.HitType.mustkeep) & " " & keep.ToLower, CInt(Module1.HitType.FP) & " " & marked.ToLower, CInt(Module1.HitType.FP) & " " & more.ToLower}, rows)
+        Assert.Equal({CInt(Module1.HitType.FP) & " " & extra.ToLower, CInt(Module1.HitType.mustkeep) & " " & keep.ToLower, CInt(Module1.HitType.FP) & " " & marked.ToLower, CInt(Module1.HitType.FP) & " " & more.ToLower}, rows)
     End Sub
 End Class

@@ -358,6 +358,18 @@ Public Class ScanningTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ScanThatFindsNothingLeavesListViewOff()
+        Make("plain.txt", data)
+        Module1.StartDir = data
+        Using main As Form1 = NewMain()
+            main.toolstrip_run.PerformClick()
+            WaitForScanEnd(main)
+            Assert.Equal(1L, Scanned())
+            Assert.False(main.button_DetailView.Enabled Or main.DetailViewToolStripMenuItem.Enabled)
+        End Using
+    End Sub
+
     ' Run, then Pause at once: the worker is held wherever it is.
     Private Function RunPaused(main As Form1) As Long
         For i As Integer = 1 To 40

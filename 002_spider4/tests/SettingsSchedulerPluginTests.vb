@@ -111,6 +111,14 @@ Public Class SettingsSchedulerPluginTests
             prefs.txt_Unified_PatternName.Text = "Badge"
             prefs.cmd_Unified_EditPattern.PerformClick()
             Assert.Contains(list.Items.Cast(Of ListViewItem), Function(i) i.Text = "[Custom]: Badge")
+            ' A malformed regex gets the message and no result; the dialog stays open.
+            prefs.txt_Unified_Regex.Text = "([0-9"
+            prefs.lbl_Unified_TestResults_Regex.Text = ""
+            Using answer As Timer = AnswerMessageBoxes()
+                prefs.cmd_Unified_Test_Regex.PerformClick()
+            End Using
+            Assert.Equal("", prefs.lbl_Unified_TestResults_Regex.Text)
+            Assert.True(prefs.Visible)
         End Using
     End Sub
 

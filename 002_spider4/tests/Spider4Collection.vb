@@ -1,0 +1,13 @@
+' The tests share the program's globals, so they run as one collection. Mono's file dialogs
+' reopen the folder they last showed (kept in ~/.mono) and, once a test's temporary folder is
+' gone, fall back to the Desktop folder; on a machine without one they stop at an error box.
+<CollectionDefinition("spider4")>
+Public Class Spider4Collection
+    Implements ICollectionFixture(Of DesktopFolder)
+End Class
+
+Public Class DesktopFolder
+    Public Sub New()
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory, Environment.SpecialFolderOption.DoNotVerify))
+    End Sub
+End Class
