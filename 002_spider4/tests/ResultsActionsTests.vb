@@ -112,10 +112,6 @@ Public Class ResultsActionsTests
         Next
     End Sub
 
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     Private Shared Function ReadZipPart(zip As String, part As String) As String
         Using z As New ZipFile(zip), r As New StreamReader(z.GetInputStream(z.GetEntry(part)))
             Return r.ReadToEnd()

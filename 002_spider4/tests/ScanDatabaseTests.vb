@@ -97,10 +97,6 @@ Public Class ScanDatabaseTests
         Return t
     End Function
 
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     <Fact>
     Public Sub ScanSavedAsWithAKeyFileIsEncryptedAndReopensOnlyWithThatKeyFile()
         Dim src As String = NewScan("work.ss3")

@@ -322,10 +322,6 @@ Public Class ScanningTests
         Return t
     End Function
 
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     Private Shared Sub ClickNext(wizard As Control)
         Dim b As Button = AllControls(wizard).OfType(Of Button).FirstOrDefault(Function(x) x.Text = "Next >" Or x.Text = "Finish")
         If b IsNot Nothing Then b.PerformClick()
