@@ -49,11 +49,14 @@ Public Class CreateUpdates
         Dim manifestCnn As SQLite.SQLiteConnection
 
         Try
+            ' A manifest left by an earlier run is replaced rather than added to.
+            IO.File.Delete(nFile)
             manifestCnn = New SQLite.SQLiteConnection("Data Source=" + nFile)
             ' The password is set before Open so the new manifest file is created encrypted.
             manifestCnn.SetPassword(pword)
             manifestCnn.Open()
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             MsgBox("Error creating manifest.", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
             Exit Sub
         End Try
@@ -97,6 +100,7 @@ Public Class CreateUpdates
                     Catch ex2 As Exception
                     End Try
 
+                    Me.Cursor = Cursors.Default
                     MsgBox("Error generating manifest.", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
                     Exit Sub
                 End Try
@@ -118,6 +122,11 @@ Public Class CreateUpdates
                     IO.File.Copy(fromFile, ToFile, True)
 
                 Catch ex As Exception
+                    Me.Cursor = Cursors.Default
+                    Try
+                        IO.File.Delete(nFile)
+                    Catch ex2 As Exception
+                    End Try
                     MsgBox("Failed to copy: " + thefile + " to the distribution folder", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
                     Exit Sub
                 End Try
