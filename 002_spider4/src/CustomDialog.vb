@@ -15,6 +15,7 @@ Public Class CustomDialog
         Me.Close()
     End Sub
     Private Sub CustomDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.KeyPreview = True
         Me.Focus()
     End Sub
 
