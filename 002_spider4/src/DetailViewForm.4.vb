@@ -320,9 +320,9 @@ Partial Public Class DetailViewForm
 
     'rewriting because the performance is bleh!
     Private Sub loadFileResults(Optional ByVal pivotRowID As Long = 0, Optional ByVal pivotDirection As SQLMatchType = SQLMatchType.GT)
-        ' Loads one page of at most max_listings hits keyed on rowid. GT reads rowids above
-        ' pivotRowID and LT reads rowids below it, both in ascending order. EQ and cleared load
-        ' nothing.
+        ' Loads one page of at most max_listings hits keyed on rowid. GT reads the rowids just
+        ' above pivotRowID and LT the rowids just below it, both shown in ascending order. EQ and
+        ' cleared load nothing.
         Dim pivotString As String = ""
         Select Case pivotDirection
             Case SQLMatchType.GT
@@ -407,7 +407,7 @@ Partial Public Class DetailViewForm
         ElseIf selected_items.Count = file_count Then
             'we can be lazy here, since there's nothing to check against the file listing, e.g. all files are represented...so just
             'do the query with no restriction on file name
-            sel_command.CommandText = "SELECT rowid,hitstring,cue,context,path from hits where hittype=@HITTYPE AND rowid" & pivotString & "@LASTID ORDER BY rowid LIMIT @MAXLIMIT"
+            sel_command.CommandText = "SELECT * FROM (SELECT rowid AS hid,hitstring,cue,context,path from hits where hittype=@HITTYPE AND rowid" & pivotString & "@LASTID ORDER BY rowid" & If(pivotDirection = SQLMatchType.LT, " DESC", "") & " LIMIT @MAXLIMIT) ORDER BY hid"
             ' LASTID, HITTYPE and MAXLIMIT are bound parameters. Only the comparison operator is
             ' spliced into the command text.
             sel_command.Parameters.AddWithValue("LASTID", pivotRowID)
@@ -423,7 +423,7 @@ Partial Public Class DetailViewForm
 
             ' The path list goes in as literals from listifyItems. The count query uses the same
             ' list, so the total covers exactly the set being paged.
-            sel_command.CommandText = "SELECT rowid,hitstring,cue,context,path from hits where hittype=@HITTYPE AND rowid" & pivotString & "@LASTID AND path IN (" & path_listing & ") ORDER BY rowid LIMIT @MAXLIMIT"
+            sel_command.CommandText = "SELECT * FROM (SELECT rowid AS hid,hitstring,cue,context,path from hits where hittype=@HITTYPE AND rowid" & pivotString & "@LASTID AND path IN (" & path_listing & ") ORDER BY rowid" & If(pivotDirection = SQLMatchType.LT, " DESC", "") & " LIMIT @MAXLIMIT) ORDER BY hid"
             sel_command.Parameters.AddWithValue("LASTID", pivotRowID)
             sel_command.Parameters.AddWithValue("HITTYPE", ht)
             sel_command.Parameters.AddWithValue("MAXLIMIT", max_listings)
@@ -487,7 +487,7 @@ Partial Public Class DetailViewForm
                     SQLmatchstr = SQLmatchstr & "," & s
                 Next
 
-                SQLmatchstr.Trim(",")
+                SQLmatchstr = SQLmatchstr.Trim(",")
 
                 ' Cue lines are joined with " > " and tabs flattened. The third Replace removes
                 ' only the first " > ", so a formatted cue of CRLF "Sheet1" CRLF "B2" becomes
@@ -545,6 +545,9 @@ Partial Public Class DetailViewForm
         Catch ex As Exception
             MsgBox("There was an unexpected exception when loading the file results.", MsgBoxStyle.Critical, "File Results Load Error")
             System.Diagnostics.Debug.Print(ex.ToString)
+            sel_reader.Close()
+            sel_command.Dispose()
+            sel_command_Count.Dispose()
         End Try
     End Sub
 
@@ -594,10 +597,14 @@ Partial Public Class DetailViewForm
             sel_command.Dispose()
             sel_reader.Close()
 
-        Catch
+        Catch ex As Exception
+            MsgBox("There was an unexpected exception when loading the false positive file names.", MsgBoxStyle.Critical, "False Positive File Names Load Error")
+            System.Diagnostics.Debug.Print(ex.ToString)
+            sel_reader.Close()
+            sel_command.Dispose()
         End Try
 
-        ' Read errors above are dropped silently, so the caption reports only the rows that were
+        ' After a read error above, the caption reports only the rows that were
         ' added before the error.
         listView_FalsePositive_Files.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
         tab_FalsePositives.Text = "False Positives (" & listView_FalsePositive_Files.Items.Count & " files)"
