@@ -206,7 +206,7 @@ Partial Public Class DetailViewForm
             Else
                 'get first item from listview1 item collection
                 item = ListView1.SelectedItems(0)
-                path = item.SubItems(1).Text
+                path = item.SubItems(4).Text
             End If
         End If
         'if the file doesn't exist, tell user
@@ -253,7 +253,7 @@ Partial Public Class DetailViewForm
             Else
                 'get first item from listview1 item collection
                 item = ListView1.SelectedItems(0)
-                targetPath = item.SubItems(1).Text
+                targetPath = item.SubItems(4).Text
             End If
         End If
         'check if folder exists
@@ -314,7 +314,7 @@ Partial Public Class DetailViewForm
                     End If
                 End If
 
-                If Path.GetExtension(targetPath) <> Nothing And (reMOZ.IsMatch(targetPath) Or reMOZ2.IsMatch(targetPath)) And (Not RedactableTxt.ContainsKey(Path.GetExtension(targetPath)) Or Not RedactableZipXML.ContainsKey(Path.GetExtension(targetPath))) Then
+                If Path.GetExtension(targetPath) <> Nothing And (reMOZ.IsMatch(targetPath) Or reMOZ2.IsMatch(targetPath)) And (Not RedactableTxt.ContainsKey(Path.GetExtension(targetPath)) And Not RedactableZipXML.ContainsKey(Path.GetExtension(targetPath))) Then
                     If MsgBox("IMPORTANT: Are you sure this file is a Thunderbird mailbox file? " & _
                         "If you redact information from this file and it is not a Thunderbird Inbox, it is very likely that you will corrupt the file and make it unuseable." & vbCrLf & _
                         "If you wish to continue redacting, click Yes." & vbCrLf & _
@@ -424,10 +424,10 @@ Partial Public Class DetailViewForm
                 Return
             Else
                 item = ListView1.SelectedItems(0)
-                'get filepath from subitem 1
-                filepath = item.SubItems(1).Text
-                'get hit from subitem 2
-                cur_hit = item.SubItems(2).Text
+                'get filepath from subitem 4
+                filepath = item.SubItems(4).Text
+                'get hit from subitem 1
+                cur_hit = item.SubItems(1).Text
 
             End If
         End If
