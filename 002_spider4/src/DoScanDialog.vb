@@ -115,7 +115,7 @@ Public Class DoScanDialog
         End If
 
         str = str & "There are " & UnscannedFiles.ToString() & " files not completed by the previous scan." & vbCrLf
-        str = str & "There are " & Incrementals.Count() & " changed files since the last scan." & vbCrLf
+        str = str & "There are " & ModifiedtFiles.ToString() & " changed files since the last scan." & vbCrLf
         str = str & "There are " & IncrNewFiles.Count().ToString() & " new files created since the last scan." & vbCrLf
         ' The deleted-files line is left out when the count is zero.
         If (IncrDeletedFiles.Count > 0) Then
