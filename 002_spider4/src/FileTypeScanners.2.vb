@@ -36,6 +36,7 @@ Partial Module FileTypeScanners
                 If (zentry.Comment <> String.Empty) Then
                     Dim r As New ArrayList
                     If (is_match(zentry.Comment, tologpath, r, cue, Nothing, Nothing)) Then
+                        results.AddRange(r)
                     End If
                 End If
 
@@ -243,6 +244,8 @@ Partial Module FileTypeScanners
             Next
 
         End While
+
+        readerOle.Close()
 
         ACE.Sort()
         JET.Sort()
