@@ -269,8 +269,8 @@ Partial Module FileTypeScanners
 
                     ' The command or reader may still be Nothing if the failure came early. The
                     ' inner Try keeps a failed close from stopping the fallback scan.
-                    oleDbCommand_Access.Dispose()
-                    oleDbDataReader_Access.Close()
+                    If oleDbCommand_Access IsNot Nothing Then oleDbCommand_Access.Dispose()
+                    If oleDbDataReader_Access IsNot Nothing Then oleDbDataReader_Access.Close()
                     oleDbConnection_Access.Close()
 
                 Catch ex2 As Exception
@@ -659,9 +659,9 @@ closeconnection:
             'closing oledbConnectoin/schema here. we need to do it because we'll probably be shunting to scan.
             Try
                 dbCommand.Dispose()
-                ' dbDataReader is Nothing if the failure came before the first ExecuteReader. That
-                ' throws here, is logged, and the fallback still runs.
-                dbDataReader.Close()
+                ' dbDataReader is Nothing if the failure came before the first ExecuteReader, so it
+                ' is only closed when it was assigned.
+                If dbDataReader IsNot Nothing Then dbDataReader.Close()
                 dbConnection.Close()
 #If DEBUG Then
 
