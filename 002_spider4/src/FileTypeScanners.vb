@@ -225,7 +225,7 @@ Partial Friend Module FileTypeScanners
                 Try
                     cFile = File.OpenRead(pPath)
                 Catch ex As Exception
-                    cFile.Close()
+                    If cFile IsNot Nothing Then cFile.Close()
                     Return name_array
                 End Try
                 ' Unlike the other archive branches, the tar stream is closed here once the
@@ -238,7 +238,7 @@ Partial Friend Module FileTypeScanners
                 Try
                     cFile = File.OpenRead(pPath)
                 Catch ex As Exception
-                    cFile.Close()
+                    If cFile IsNot Nothing Then cFile.Close()
                     Return name_array
                 End Try
                 Return process_bzip_archive(cFile, mbox_path, worker, e, cue, attachment, mbox_path)
@@ -324,7 +324,7 @@ DelegateAsBitstream:
         Dim node_id As String = ""
 
         'Perform cue match, send to log file
-        Dim sr As StreamReader
+        Dim sr As StreamReader = Nothing
 
         Try
             Debug.Print("*****Step 1")
@@ -351,6 +351,7 @@ DelegateAsBitstream:
         Catch Ex As Exception
             ' Any read error ends the loop and returns the matches gathered so far.
             Debug.Print(Ex.ToString)
+            If sr IsNot Nothing Then sr.Close()
         End Try
 
         Return name_array
