@@ -223,6 +223,7 @@ Partial Module FileTypeScanners
         Dim theData(chunkSize) As Byte
 
         Dim tempFile As String = String.Empty
+        Dim fsO As IO.FileStream = Nothing
 
         Try
             tempFile = IO.Path.GetTempFileName()
@@ -235,7 +236,7 @@ Partial Module FileTypeScanners
             End If
 
             sDebugPrint("   dump_stremp_tmp -> dumping file...")
-            Dim fsO As New IO.FileStream(tempFile, IO.FileMode.Create, IO.FileAccess.Write)
+            fsO = New IO.FileStream(tempFile, IO.FileMode.Create, IO.FileAccess.Write)
 
             bytesRead = ppath.Read(theData, 0, chunkSize)
             Do While bytesRead <> 0
@@ -255,6 +256,9 @@ Partial Module FileTypeScanners
         Catch ex As Exception
             sDebugPrint("   dump_stremp_tmp -> general exception: " & ex.ToString)
             Try
+                If fsO IsNot Nothing Then
+                    fsO.Close()
+                End If
                 If (tempFile <> String.Empty) And IO.File.Exists(tempFile) Then
                     wipe(tempFile, WipeTarget.File, WipeMethod.Delete, WipeWhenDone.Delete, True)
                 End If
