@@ -12,6 +12,7 @@ Partial Module FileTypeScanners
 
         Dim returnMe As New ArrayList
         Dim oDbf As New SocialExplorer.IO.FastDBF.DbfFile()
+        Dim scanPath As String = pPath
 
         Dim iCol = 0
         Dim sAlldbfrecord As New StringBuilder
@@ -45,9 +46,9 @@ Partial Module FileTypeScanners
             sDebugPrint("process_fastdbf -> closing dbffile")
             oDbf.Close()
             If attachment = True Then
-                ' From here on pPath holds the logged path for attachments. The catch block reuses
-                ' pPath, so the path it reports and rescans depends on whether the failure came
-                ' before or after this point.
+                ' From here on pPath holds the logged path for attachments. The catch block reports
+                ' pPath, so the path it reports depends on whether the failure came before or
+                ' after this point; the rescan always uses the original file.
                 pPath = tologpath
             End If
 
@@ -70,7 +71,7 @@ Partial Module FileTypeScanners
 
                 LogHandler.notice_send(Module1.MessageType.notice, pPath, "shunting to scan(func), (process_fastdbf -> genexception): " + cue, False, worker)
                 ' Falls back to the generic scan and returns its result, not returnMe.
-                Return scan(pPath, tologpath, worker, e, cue, attachment, mbox_path, True)
+                Return scan(scanPath, tologpath, worker, e, cue, attachment, mbox_path, True)
 
             Catch eInnerScan As Exception
                 sDebugPrint("process_fastdbf -> general exception -> shunting to scan(function) -> exception shunting: " & eInnerScan.ToString())
