@@ -124,6 +124,7 @@ Partial Public Class Form1
                 path = m_reader(0)
                 hitstring = m_reader(1)
                 rowid = m_reader(2)
+                Call AddResults(SSPF(path), SSPF(hitstring), resultsview)
                 ' first_rowID takes the first row read and last_rowID the latest one, so the next
                 ' page query starts from these bounds.
                 If foundFirstID = False Then
@@ -159,6 +160,7 @@ Partial Public Class Form1
                 path = m_reader(0)
                 hitstring = m_reader(1)
                 rowid = m_reader(2)
+                Call AddResults(SSPF(path), SSPF(hitstring), resultsview)
                 If foundFirstID = False Then
                     first_rowID = rowid
                     foundFirstID = True
@@ -254,8 +256,8 @@ Partial Public Class Form1
         Dim third As Integer
         Dim fourth As Integer
         Dim full As Integer
-        ' At 185 pixels or less the share is not positive. At exactly 185 every visible panel is
-        ' set to 0 and counts as hidden from then on.
+        ' At 185 pixels or less the share is not positive. Visible panels are then kept at
+        ' min_size, so they still count as shown.
         half = ((FlowLayoutPanel1.Height - controlOffset) - (heightAdjustment * 4)) / 2
         third = ((FlowLayoutPanel1.Height - controlOffset) - (heightAdjustment * 4)) / 3
         fourth = ((FlowLayoutPanel1.Height - controlOffset) - (heightAdjustment * 4)) / 4
@@ -300,6 +302,9 @@ Partial Public Class Form1
                 'handles getting lost
                 mySize = 0
         End Select
+        If mySize < min_size Then
+            mySize = min_size
+        End If
 
         If Panel_FP_View.Height > 0 Then
             Panel_FP_View.Height = mySize
@@ -377,7 +382,7 @@ Partial Public Class Form1
     Private Sub SplitContainer1_Paint(sender As Object, e As PaintEventArgs) Handles SplitContainer1.Paint
         Dim mySplitContainer As SplitContainer = TryCast(sender, SplitContainer)
 
-        Dim arrow(3) As Point
+        Dim arrow(2) As Point
         Dim center_Width As Integer = mySplitContainer.Width
         Dim center_Height As Integer = mySplitContainer.Height
         Dim split_dist As Integer = mySplitContainer.SplitterDistance
@@ -413,7 +418,7 @@ Partial Public Class Form1
         ' The bottom triangle points right and the top one points left. Their spans, Height-40 to
         ' Height-20 and 10 to 30, are the button rectangles used by Click and MouseMove. Both
         ' triangles always use SplitterDistance as an X position.
-        Dim left_arrow(4) As Point
+        Dim left_arrow(3) As Point
         left_arrow(0) = New Point(CInt(split_dist + split_width * 0.25), CInt(center_Height - 40))
         left_arrow(1) = New Point(CInt(split_dist + split_width * 0.8), CInt(center_Height - 30))
         left_arrow(2) = New Point(left_arrow(0).X, left_arrow(0).Y + 20)
