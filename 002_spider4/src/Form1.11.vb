@@ -81,6 +81,9 @@ Partial Public Class Form1
 
             ' Draw the string.
             e.Graphics.DrawString(itemString, itemFont, normaltext, e.Bounds, StringFormat.GenericDefault)
+            normaltext.Dispose()
+            highlight.Dispose()
+            highlightText.Dispose()
         End If
 
         ' Draw a box around the control when it has the input focus.
@@ -164,8 +167,8 @@ Partial Public Class Form1
             Dim fullPath As String = MovedTreeNode.Name.Substring(5)
             ' The move is done by the same handler as the menu item, with the list box as sender.
             smovemenuitem_Click(sender, e)   'well, this seems a bit silly.
-            ListBox_SMove_View.BackColor = SystemColors.Window
         End If
+        ListBox_SMove_View.BackColor = SystemColors.Window
 
     End Sub
 
@@ -176,8 +179,8 @@ Partial Public Class Form1
 
             ' The erase is done by the same handler as the menu item, with the list box as sender.
             serasemenuitem_Click(sender, e)
-            ListBox_4_View.BackColor = SystemColors.Window
         End If
+        ListBox_4_View.BackColor = SystemColors.Window
     End Sub
 
     Private Sub ListBox_FP_View_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox_FP_View.DragLeave
@@ -306,7 +309,7 @@ Partial Public Class Form1
         ' After Load Scan StateFileName still names the scan closed before it; cnn names the one open.
         SQL.GetStateInUse()
         statefile = Path.GetFileName(StateFileName)
-        statedir = Path.GetFullPath(StateFileName)
+        statedir = Path.GetDirectoryName(Path.GetFullPath(StateFileName))
         sDebugPrint("Save Scan As -> Grabbing file paths -> apppath = " & apppath)
         sDebugPrint("Save Scan As -> Grabbing file paths -> statefile = " & statefile)
         ' The state file's path is compared with the per-user application data folder. Contains is
@@ -356,11 +359,16 @@ Partial Public Class Form1
             Try
                 sDebugPrint("Save Scan As -> Overwrite existing destination file.")
                 ' File.Copy below does not overwrite, so an existing destination is wiped and
-                ' deleted first. If the wipe throws, the error is ignored and the copy then throws
-                ' because the file still exists.
+                ' deleted first. If the wipe throws and the file still exists, the save stops
+                ' here.
                 Module2.wipe(Trim(destination), Module2.WipeTarget.File, Module2.WipeMethod.DoD_7Pass, Module2.WipeWhenDone.Delete, False)
                 cnn.ConnectionString = ""
             Catch ex As Exception
+                sDebugPrint("Save Scan As -> Overwrite existing destination file -> Exception: " & ex.ToString)
+                If File.Exists(destination) Then
+                    DiscreetBox("Unable to overwrite the existing file. The scan was not saved.", MsgBoxStyle.Critical, "Unable to Save Scan")
+                    Exit Sub
+                End If
                 Exit Try
             End Try
 
