@@ -42,7 +42,7 @@ Partial Public Class Form1
 
         ' The keyboard menu key sets up the context menu for the selected node, passing its image
         ' index as the node kind.
-        If e.KeyCode = Keys.Apps Then
+        If e.KeyCode = Keys.Apps AndAlso resultsview.SelectedNode IsNot Nothing Then
 
             ChangeContextMenu(resultsview.SelectedNode, resultsview.SelectedNode.ImageIndex)
         End If
