@@ -151,10 +151,10 @@ Partial Public Class Form1
                         If manHashAdderResult = Windows.Forms.DialogResult.Cancel Then
                             'cancelled the manual addition of a hash.
                             'add this item to the list of errors and terminate the Add process
-                            ErrList.Add(originalPath)
-                            ' Returns the bits gathered so far, so files added before this one
+                            ErrList.Add(New ListViewItem(New String() {originalPath, "(cancelled) the manual hash entry was cancelled."}))
+                            ' Ends the loop with the bits gathered so far, so files added before this one
                             ' keep their True marks and the rest stay False.
-                            Return CBArray
+                            Exit For
                         Else
                             'hash added, now add to Global Ignore, the list of hashes, and the DB.
                             Dim hashval2 As String = manHashAdder.FPHash.Text
@@ -356,7 +356,7 @@ Partial Public Class Form1
                     ' exists. That exception is what leads to the overwrite prompt below.
                     File.Copy(originalPath, DestPath)
                     MoveSuccessB = True
-                Catch ex1 As IOException
+                Catch ex1 As IOException When File.Exists(DestPath)
                     Dim CDIA As CustomDialog
                     If fileCount = 1 Then
                         CDIA = New CustomDialog(originalPath + " already exists at the destination." + vbNewLine + "Would you like overwrite the destination file or cancel moving this file?", "Destination file already exists", "Overwrite", "Cancel")
