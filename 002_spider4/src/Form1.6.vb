@@ -159,6 +159,8 @@ Partial Public Class Form1
                 End If
             Next
 
+            daParentNode = daTree.Nodes(0).Nodes.Add("file:" & targPath, targPath)
+            daNode = daParentNode
             If targLocDesc <> String.Empty Then daNode = getSubNode(daNode, targLocDesc)
             daHitNode = daNode.Nodes.Add(targLoc, daMatch)
             If checked_nodes.Contains(targLoc) Then
@@ -176,7 +178,7 @@ Partial Public Class Form1
                 Debug.WriteLine("Exception: " & ex.ToString)
                 daToolTip = ex.ToString
             End Try
-            daNode.ToolTipText = daToolTip
+            daParentNode.ToolTipText = daToolTip
         End If
     End Sub
 
