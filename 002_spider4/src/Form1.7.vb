@@ -176,6 +176,10 @@ Partial Public Class Form1
                     worker.ReportProgress(0, fusConstructor(formObjectType.STATUSMSG, SSPF("Scanning Suspended. You may resume at any time.")))
                     worker.ReportProgress(100)
                     sDebugPrint("processfiles -> CancellationPending")
+                    If special_CommitPerDrive Then
+                        trans.Commit()
+                        trans.Dispose()
+                    End If
                     ' Cancelling leaves through endloop, so the processed count, the remote
                     ' message and the total time are still recorded.
                     GoTo endloop
@@ -189,6 +193,9 @@ Partial Public Class Form1
                     filetimeCreate = System.IO.File.GetCreationTime(filepath)
                 Catch ex As Exception
                     sDebugPrint("processFiles -> Exception getting current atime on " & filepath & ": " & ex.ToString)
+                    filetimeAccess = Nothing
+                    filetimeWrite = Nothing
+                    filetimeCreate = Nothing
                 End Try
 
                 Try
@@ -213,6 +220,10 @@ Partial Public Class Form1
                 Catch ex As Exception
                     sDebugPrint("processFiles -> Exception processFiles -> DFE :" & ex.ToString)
                     notice_send(MessageType.notice, filepath, "Exception in processFiles->DFE (1)", False, worker)
+                    If Not special_CommitPerDrive Then
+                        trans.Commit()
+                        trans.Dispose()
+                    End If
                     selectTotalFiles += 1
                     Continue For
                 End Try
@@ -309,7 +320,7 @@ Partial Public Class Form1
 
 
                 Try
-                    If (SpiderDiskModeOptions And DiskModeOptions.NoAtime) = DiskModeOptions.NoAtime Then
+                    If (SpiderDiskModeOptions And DiskModeOptions.NoAtime) = DiskModeOptions.NoAtime AndAlso filetimeAccess <> Date.MinValue Then
 
                         reset_atime(filepath, filetimeAccess)
 
@@ -335,11 +346,12 @@ Partial Public Class Form1
                         End If
                     End If
 
-                    selectTotalFiles += 1
 
 
                 Catch ex As Exception
                     sDebugPrint("processFiles -> progress update exception: " & ex.ToString)
+                Finally
+                    selectTotalFiles += 1
                 End Try
 
             Next filepath
@@ -497,6 +509,8 @@ endloop:
         Else
             worker.ReportProgress(0, fusConstructor(formObjectType.STATUSMSG, SSPF("Unknown scan mode")))
             e.Cancel = True
+            stopHeartbeatTimer()
+            scanID = ""
             ' Returning here skips the end time, indexes and state update.
             Exit Sub
         End If
