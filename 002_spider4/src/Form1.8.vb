@@ -74,7 +74,7 @@ Partial Public Class Form1
 
             If Not Path.GetExtension(filepath) = vbNullString Then
                 If Moz_Mail_Matcher.IsMatch(filepath) Or Moz_Mail_Matcher2.IsMatch(filepath) Then
-                    If Not RedactableTxt.ContainsKey(Path.GetExtension(filepath)) Or Not RedactableZipXML.ContainsKey(Path.GetExtension(filepath)) Then _
+                    If Not RedactableTxt.ContainsKey(Path.GetExtension(filepath)) And Not RedactableZipXML.ContainsKey(Path.GetExtension(filepath)) Then _
                         If MsgBox("IMPORTANT: Are you sure this file is a Thunderbird mailbox file? If you redact information from this file and it is not a Thunderbird Inbox, it is very likely that you will corrupt the file and make it unuseable." & vbCrLf & "If you wish to continue redacting, click Yes." & vbCrLf & "Click No to cancel this redaction.", MsgBoxStyle.YesNo, "Confirm Redaction") = MsgBoxResult.No Then Exit Sub
                 End If
             End If
@@ -96,11 +96,12 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             ElseIf Path.GetExtension(filepath).ToLower = ".doc" Then
+                Dim wordApp As Microsoft.Office.Interop.Word.Application = Nothing
                 Try
                     Debug.Print("past Else-If")
                     ' A new Word instance is started for each redaction and quit on both the
                     ' success path and the failure path.
-                    Dim wordApp As Microsoft.Office.Interop.Word.Application = New Microsoft.Office.Interop.Word.ApplicationClass
+                    wordApp = New Microsoft.Office.Interop.Word.ApplicationClass
                     If Not RedactInWord2003File(filepath, redactBytes, wordApp) Then
                         Me.Cursor = Cursors.Default
                         MsgBox("Failed to remove sensitive data from file " & filepath, MsgBoxStyle.Critical, OUR_NAME)
@@ -109,6 +110,10 @@ Partial Public Class Form1
                     End If
                     wordApp.Quit()
                 Catch tryit As Exception
+                    Try
+                        If wordApp IsNot Nothing Then wordApp.Quit()
+                    Catch
+                    End Try
                     Me.Cursor = Cursors.Default
                     MsgBox("Unable to redact from this file: " & filepath & vbCrLf & vbCrLf & "Microsoft Office 2003 or higher must be installed on this machine.", MsgBoxStyle.Critical, OUR_NAME)
                     Debug.Print(tryit.ToString)
@@ -200,9 +205,10 @@ Partial Public Class Form1
                 Exit Sub
             End If
         ElseIf Path.GetExtension(node.Name.Substring(5)).ToLower = ".doc" Then
+            Dim wordApp As Microsoft.Office.Interop.Word.Application = Nothing
             Try
                 Debug.Print("past Else-If")
-                Dim wordApp As Microsoft.Office.Interop.Word.Application = New Microsoft.Office.Interop.Word.ApplicationClass
+                wordApp = New Microsoft.Office.Interop.Word.ApplicationClass
                 If Not RedactInWord2003File(node.Name.Substring(5), redactBytes, wordApp) Then
                     Me.Cursor = Cursors.Default
                     MsgBox("Failed to remove sensitive data from file " & node.Name.Substring(5), MsgBoxStyle.Critical, OUR_NAME)
@@ -211,6 +217,10 @@ Partial Public Class Form1
                 End If
                 wordApp.Quit()
             Catch tryit As Exception
+                Try
+                    If wordApp IsNot Nothing Then wordApp.Quit()
+                Catch
+                End Try
                 Me.Cursor = Cursors.Default
                 MsgBox("Unable to redact from this file: " & node.Name.Substring(5) & vbCrLf & vbCrLf & "Microsoft Office 2003 or higher must be installed on this machine.", MsgBoxStyle.Critical, OUR_NAME)
                 Debug.Print(tryit.ToString)
@@ -290,8 +300,10 @@ Partial Public Class Form1
                 Select Case CType(DiscreetBox("This scan was run on a different host.  Click Yes to run the reporting wizard, No to load the file anyway, Cancel to stop this import.", _
                                         MsgBoxStyle.YesNoCancel, OUR_NAME), DialogResult)
                     Case DialogResult.Abort, DialogResult.Cancel
+                        oldcmd.Dispose()
                         Exit Sub
                     Case DialogResult.Yes
+                        oldcmd.Dispose()
                         Dim reportwizard As New ExportReport
                         reportwizard.ShowDialog()
                         Exit Sub
@@ -365,6 +377,8 @@ Partial Public Class Form1
             oldreader2.Close()
             ' This drops the tree reference held in the argument array passed to AddResults.
             Array.Clear(pV, 0, 1)
+        Else
+            oldcmd.Dispose()
         End If
 
         sDebugPrint("ABOUT TO CHECK INVOKEREQUIRED")
