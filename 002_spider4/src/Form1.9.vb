@@ -109,12 +109,11 @@ Partial Public Class Form1
 
             PREFS_FORM.ShowDialog()
         End If
-        Prefs_Form_Exists = False
-
         If ConfigChange = True Then
             Prefs_Form_Exists = True
             ConfigChange = False
         End If
+        Prefs_Form_Exists = False
 
         button_Stats.Visible = special_statsFormVisible
         ScanStatisticsToolStripMenuItem.Visible = special_statsFormVisible
@@ -481,7 +480,7 @@ Partial Public Class Form1
                                     (re_mozMail.IsMatch(ph) Or re_mozMail2.IsMatch(ph))) _
                                 And _
                                     ( _
-                                    (Not RedactableTxt.ContainsKey(Path.GetExtension(ph))) Or _
+                                    (Not RedactableTxt.ContainsKey(Path.GetExtension(ph))) And _
                                     (Not RedactableZipXML.ContainsKey(Path.GetExtension(ph))) _
                                     ) _
                                     Then
@@ -584,11 +583,12 @@ Partial Public Class Form1
                     End If
 
                 ElseIf Path.GetExtension(parent).ToLower = ".doc" Then
+                    Dim WORD_APPLICATION As Microsoft.Office.Interop.Word.Application = Nothing
                     Try
                         sDebugPrint("past Else-If")
                         ' A separate Word instance is created for each .doc file, and Quit is
                         ' called on it before the next file is processed.
-                        Dim WORD_APPLICATION As Microsoft.Office.Interop.Word.Application = New Microsoft.Office.Interop.Word.ApplicationClass()
+                        WORD_APPLICATION = New Microsoft.Office.Interop.Word.ApplicationClass()
 
                         If Not RedactInWord2003File(parent, hits_to_redact, WORD_APPLICATION) Then
                             Me.Cursor = Cursors.Default
@@ -596,7 +596,6 @@ Partial Public Class Form1
                             zipError = True
                             redactErr.Add(New ListViewItem(New String() {parent, "there was an unspecified error in " & _
                                                             "processing the Word2003 file resulting in failture to remove the data."}))
-                            WORD_APPLICATION.Quit()
                         End If
 
                         WORD_APPLICATION.Quit()
@@ -608,6 +607,11 @@ Partial Public Class Form1
                         ' time the rewrite is done.  It may be beneficial to attempt to re-zero the file here
                         ' but that will have to wait for a period of stable clean functionality ...:)
                         sDebugPrint(wordex.ToString())
+                        Try
+                            If WORD_APPLICATION IsNot Nothing Then WORD_APPLICATION.Quit()
+                        Catch quitex As Exception
+                            sDebugPrint(quitex.ToString())
+                        End Try
                         redactErr.Add(New ListViewItem(New String() {parent, "there was an unexpected exception when " & _
                                                         "processing the Word2003 file resulting in failture to remove the data."}))
                     End Try
