@@ -159,96 +159,100 @@ Module IncrementalSearcher
                 End If
 
 
-                If IO.Directory.Exists(subEntry) Then
-                    If (worker Is Nothing) Then
-                        Debug.Print("Searching directory " + subEntry)
-                    Else
-                        worker.ReportProgress(0, "Searching directory " + subEntry)
-
-                        'Check to see if we're being paused.
-                        threadPause.WaitOne(Timeout.Infinite)
-
-                        'Check for cancel event.
-                        If worker.CancellationPending Then
-                            Debug.Print("IncrementalSearcher Cancellation Pending - B - " + CStr(Now))
-                            Exit For
-                        End If
-                    End If
-
-                    ' Recursion happens if either the disk mode flag or the command-line option
-                    ' asks for it.
-                    If CBool((SpiderDiskModeOptions And DiskModeOptions.Recurse) Or _
-                        MyArgs.Item(ArgOpts.recurse)) Then
-                        Debug.Print(")))))))))))))))))))))))) Recurse!")
-                        'recursive search
-                        output.AddRange(IncrementalSearch(subEntry, cutoff, worker))
-
-                    End If
-
-                Else
-                    'subentry is a file...
-                    If IsAcceptableFile(subEntry, worker) Then
-                        If SQL.wasFileScanned(subEntry) Then
-
-                            Debug.Print("is AcceptableFile and IS in filescan: " + subEntry)
-                            Dim tmpmtime As Date = IO.File.GetLastWriteTime(subEntry)
-                            ' Both stamps are cut to whole seconds so that only the second is
-                            ' compared; 10:15:30.700 on disk against 10:15:30 stored counts as
-                            ' unchanged.
-                            Dim current_mTime As Date = New Date(tmpmtime.Year, tmpmtime.Month, tmpmtime.Day, tmpmtime.Hour, tmpmtime.Minute, tmpmtime.Second)
-                            Dim tmp As Date = SQL.GetFileDateStamp(subEntry, DateMatch.modifytime, cnn)
-
-                            Dim scanned_mtime As New Date(tmp.Year, tmp.Month, tmp.Day, tmp.Hour, tmp.Minute, tmp.Second)
-
-                            ' Only a strictly newer write time counts as modified. An equal or
-                            ' older time leaves the file out.
-                            If Date.Compare(current_mTime, scanned_mtime) > 0 Then
-                                Debug.Print("is AcceptableFile and IS in filescan AND younger than last change: " + subEntry + "/" + CStr(IO.File.GetLastWriteTime(subEntry)) + " vs. " + CStr(SQL.GetFileDateStamp(subEntry, DateMatch.modifytime, cnn)))
-                                output.Add(subEntry)
-                                changedFiles += 1
-                            Else
-                                Debug.Print("is AcceptableFile and IS in filescan AND older than last change: " + subEntry + "/" + CStr(IO.File.GetLastWriteTime(subEntry)) + " vs. " + CStr(SQL.GetFileDateStamp(subEntry, DateMatch.modifytime, cnn)))
-                                Debug.Print("current_mtime vs scanned_mtime: " + CStr(current_mTime) + " vs. " + CStr(scanned_mtime))
-                            End If
-                        Else
-
-                            ' A file listed in the scan table but not marked scanned goes into
-                            ' neither list.
-                            If SQL.isFileInScan(subEntry) Then
-                                Debug.Print("is AcceptableFile and infilescan, but likely not scanned: " + subEntry)
-                            Else
-                                Debug.Print("is AcceptableFile and not in filescan: " + subEntry)
-                                ' New files are collected in IncrNewFiles as a side effect and are
-                                ' not part of the returned list.
-                                IncrNewFiles.Add(subEntry)
-                            End If
-                        End If
-
+                Try
+                    If IO.Directory.Exists(subEntry) Then
                         If (worker Is Nothing) Then
-                            Debug.Print("Found file " + subEntry)
+                            Debug.Print("Searching directory " + subEntry)
                         Else
-                            worker.ReportProgress(0, "Found file " + subEntry)
+                            worker.ReportProgress(0, "Searching directory " + subEntry)
 
                             'Check to see if we're being paused.
                             threadPause.WaitOne(Timeout.Infinite)
 
                             'Check for cancel event.
                             If worker.CancellationPending Then
-                                Debug.Print("IncrementalSearcher Cancellation Pending - C - " + CStr(Now))
+                                Debug.Print("IncrementalSearcher Cancellation Pending - B - " + CStr(Now))
                                 Exit For
                             End If
                         End If
-                    Else
-                        Debug.Print("is NOT acceptable file: " + subEntry)
-                    End If
 
-                End If
+                        ' Recursion happens if either the disk mode flag or the command-line option
+                        ' asks for it.
+                        If CBool((SpiderDiskModeOptions And DiskModeOptions.Recurse) Or _
+                            MyArgs.Item(ArgOpts.recurse)) Then
+                            Debug.Print(")))))))))))))))))))))))) Recurse!")
+                            'recursive search
+                            output.AddRange(IncrementalSearch(subEntry, cutoff, worker))
+
+                        End If
+
+                    Else
+                        'subentry is a file...
+                        If IsAcceptableFile(subEntry, worker) Then
+                            If SQL.wasFileScanned(subEntry) Then
+
+                                Debug.Print("is AcceptableFile and IS in filescan: " + subEntry)
+                                Dim tmpmtime As Date = IO.File.GetLastWriteTime(subEntry)
+                                ' Both stamps are cut to whole seconds so that only the second is
+                                ' compared; 10:15:30.700 on disk against 10:15:30 stored counts as
+                                ' unchanged.
+                                Dim current_mTime As Date = New Date(tmpmtime.Year, tmpmtime.Month, tmpmtime.Day, tmpmtime.Hour, tmpmtime.Minute, tmpmtime.Second)
+                                Dim tmp As Date = SQL.GetFileDateStamp(subEntry, DateMatch.modifytime, cnn)
+
+                                Dim scanned_mtime As New Date(tmp.Year, tmp.Month, tmp.Day, tmp.Hour, tmp.Minute, tmp.Second)
+
+                                ' Only a strictly newer write time counts as modified. An equal or
+                                ' older time leaves the file out.
+                                If Date.Compare(current_mTime, scanned_mtime) > 0 Then
+                                    Debug.Print("is AcceptableFile and IS in filescan AND younger than last change: " + subEntry + "/" + CStr(IO.File.GetLastWriteTime(subEntry)) + " vs. " + CStr(SQL.GetFileDateStamp(subEntry, DateMatch.modifytime, cnn)))
+                                    output.Add(subEntry)
+                                    changedFiles += 1
+                                Else
+                                    Debug.Print("is AcceptableFile and IS in filescan AND older than last change: " + subEntry + "/" + CStr(IO.File.GetLastWriteTime(subEntry)) + " vs. " + CStr(SQL.GetFileDateStamp(subEntry, DateMatch.modifytime, cnn)))
+                                    Debug.Print("current_mtime vs scanned_mtime: " + CStr(current_mTime) + " vs. " + CStr(scanned_mtime))
+                                End If
+                            Else
+
+                                ' A file listed in the scan table but not marked scanned goes into
+                                ' neither list.
+                                If SQL.isFileInScan(subEntry) Then
+                                    Debug.Print("is AcceptableFile and infilescan, but likely not scanned: " + subEntry)
+                                Else
+                                    Debug.Print("is AcceptableFile and not in filescan: " + subEntry)
+                                    ' New files are collected in IncrNewFiles as a side effect and are
+                                    ' not part of the returned list.
+                                    IncrNewFiles.Add(subEntry)
+                                End If
+                            End If
+
+                            If (worker Is Nothing) Then
+                                Debug.Print("Found file " + subEntry)
+                            Else
+                                worker.ReportProgress(0, "Found file " + subEntry)
+
+                                'Check to see if we're being paused.
+                                threadPause.WaitOne(Timeout.Infinite)
+
+                                'Check for cancel event.
+                                If worker.CancellationPending Then
+                                    Debug.Print("IncrementalSearcher Cancellation Pending - C - " + CStr(Now))
+                                    Exit For
+                                End If
+                            End If
+                        Else
+                            Debug.Print("is NOT acceptable file: " + subEntry)
+                        End If
+
+                    End If
+                Catch entryEx As Exception
+                    Debug.Print("Incremental Search entry exception: " + subEntry + " " + entryEx.ToString)
+                End Try
 
             Next
 
         Catch ex As Exception
-            ' Any exception ends this level with what it had collected so far. A caller keeps
-            ' going with its remaining entries.
+            ' An exception outside a single entry ends this level with what it had collected so
+            ' far. A caller keeps going with its remaining entries.
             Debug.Print("Incremental Search Exception: " + ex.ToString)
         End Try
 
