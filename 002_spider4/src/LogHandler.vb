@@ -16,6 +16,7 @@ Module LogHandler
     Public syslog_fail_buffer As Queue = New Queue
     Public syslog_counter As Integer = 0
     Public scanID As String = ""
+    Private syslogPingHandler As System.Timers.ElapsedEventHandler
 
     Public Function gen_header(ByVal lopts As LogMask) As String
 
@@ -48,6 +49,7 @@ Module LogHandler
         If (lopts And LogMask.attrRegex) Then header = header & "REGEX" & My.Resources.CSVDelimiter
         ' TOTAL MATCHES is left out of hit reports, where craft_hit_csv_entry writes no count.
         If (lopts And LogMask.attrTotalMatches) And (SpiderReportType <> ReportType.HitReport) Then header = header & "TOTAL MATCHES" & My.Resources.CSVDelimiter
+        If (lopts And LogMask.attrDriveType) Then header = header & "DRIVE TYPE" & My.Resources.CSVDelimiter
 
         ' Every column name is followed by a delimiter, so the last one is trimmed. With no
         ' optional flags the header ends at SCAN DATE.
@@ -81,9 +83,9 @@ Module LogHandler
         Dim sha1Provider As SHA1CryptoServiceProvider = New SHA1CryptoServiceProvider
 
         Try
-            Dim fs As New FileStream(pPath, FileMode.Open, System.IO.FileAccess.Read)
-            sha1Provider.ComputeHash(fs)
-            fs.Close()
+            Using fs As New FileStream(pPath, FileMode.Open, System.IO.FileAccess.Read)
+                sha1Provider.ComputeHash(fs)
+            End Using
             Dim hash() As Byte = sha1Provider.Hash
             Dim strTemp As New StringBuilder
             Dim MyByte As Byte
@@ -246,46 +248,46 @@ Module LogHandler
                 '********* 04-23-2011
                 fAttr = IO.File.GetAttributes(pPath)
                 Debug.WriteLine("fAttr: " & fAttr.ToString)
-                If fAttr = IO.FileAttributes.Archive Then
+                If (fAttr And IO.FileAttributes.Archive) <> 0 Then
                     current_csv_record = current_csv_record + "Archive "
                 End If
-                If fAttr = IO.FileAttributes.Compressed Then
+                If (fAttr And IO.FileAttributes.Compressed) <> 0 Then
                     current_csv_record = current_csv_record + "Compressed "
                 End If
-                If fAttr = IO.FileAttributes.Device Then
+                If (fAttr And IO.FileAttributes.Device) <> 0 Then
                     current_csv_record = current_csv_record + "Device "
                 End If
-                If fAttr = IO.FileAttributes.Directory Then
+                If (fAttr And IO.FileAttributes.Directory) <> 0 Then
                     current_csv_record = current_csv_record + "Directory "
                 End If
-                If fAttr = IO.FileAttributes.Encrypted Then
+                If (fAttr And IO.FileAttributes.Encrypted) <> 0 Then
                     current_csv_record = current_csv_record + "Encrypted "
                 End If
-                If fAttr = IO.FileAttributes.Hidden Then
+                If (fAttr And IO.FileAttributes.Hidden) <> 0 Then
                     current_csv_record = current_csv_record + "Hidden "
                 End If
-                If fAttr = IO.FileAttributes.Normal Then
+                If (fAttr And IO.FileAttributes.Normal) <> 0 Then
                     current_csv_record = current_csv_record + "Normal "
                 End If
-                If fAttr = IO.FileAttributes.NotContentIndexed Then
+                If (fAttr And IO.FileAttributes.NotContentIndexed) <> 0 Then
                     current_csv_record = current_csv_record + "NotContentIndexed "
                 End If
-                If fAttr = IO.FileAttributes.Offline Then
+                If (fAttr And IO.FileAttributes.Offline) <> 0 Then
                     current_csv_record = current_csv_record + "Offline "
                 End If
-                If fAttr = IO.FileAttributes.ReadOnly Then
+                If (fAttr And IO.FileAttributes.ReadOnly) <> 0 Then
                     current_csv_record = current_csv_record + "ReadOnly "
                 End If
-                If fAttr = IO.FileAttributes.ReparsePoint Then
+                If (fAttr And IO.FileAttributes.ReparsePoint) <> 0 Then
                     current_csv_record = current_csv_record + "ReparsePoint "
                 End If
-                If fAttr = IO.FileAttributes.SparseFile Then
+                If (fAttr And IO.FileAttributes.SparseFile) <> 0 Then
                     current_csv_record = current_csv_record + "Sparse "
                 End If
-                If fAttr = IO.FileAttributes.System Then
+                If (fAttr And IO.FileAttributes.System) <> 0 Then
                     current_csv_record = current_csv_record + "System "
                 End If
-                If fAttr = IO.FileAttributes.Temporary Then
+                If (fAttr And IO.FileAttributes.Temporary) <> 0 Then
                     current_csv_record = current_csv_record + "Temporary "
                 End If
                 '********* End 04-23-2011
@@ -508,46 +510,46 @@ Module LogHandler
                 '********* 04-23-2011
                 fAttr = IO.File.GetAttributes(pPath)
                 Debug.WriteLine("fAttr: " & fAttr.ToString)
-                If fAttr = IO.FileAttributes.Archive Then
+                If (fAttr And IO.FileAttributes.Archive) <> 0 Then
                     current_csv_record = current_csv_record + "Archive "
                 End If
-                If fAttr = IO.FileAttributes.Compressed Then
+                If (fAttr And IO.FileAttributes.Compressed) <> 0 Then
                     current_csv_record = current_csv_record + "Compressed "
                 End If
-                If fAttr = IO.FileAttributes.Device Then
+                If (fAttr And IO.FileAttributes.Device) <> 0 Then
                     current_csv_record = current_csv_record + "Device "
                 End If
-                If fAttr = IO.FileAttributes.Directory Then
+                If (fAttr And IO.FileAttributes.Directory) <> 0 Then
                     current_csv_record = current_csv_record + "Directory "
                 End If
-                If fAttr = IO.FileAttributes.Encrypted Then
+                If (fAttr And IO.FileAttributes.Encrypted) <> 0 Then
                     current_csv_record = current_csv_record + "Encrypted "
                 End If
-                If fAttr = IO.FileAttributes.Hidden Then
+                If (fAttr And IO.FileAttributes.Hidden) <> 0 Then
                     current_csv_record = current_csv_record + "Hidden "
                 End If
-                If fAttr = IO.FileAttributes.Normal Then
+                If (fAttr And IO.FileAttributes.Normal) <> 0 Then
                     current_csv_record = current_csv_record + "Normal "
                 End If
-                If fAttr = IO.FileAttributes.NotContentIndexed Then
+                If (fAttr And IO.FileAttributes.NotContentIndexed) <> 0 Then
                     current_csv_record = current_csv_record + "NotContentIndexed "
                 End If
-                If fAttr = IO.FileAttributes.Offline Then
+                If (fAttr And IO.FileAttributes.Offline) <> 0 Then
                     current_csv_record = current_csv_record + "Offline "
                 End If
-                If fAttr = IO.FileAttributes.ReadOnly Then
+                If (fAttr And IO.FileAttributes.ReadOnly) <> 0 Then
                     current_csv_record = current_csv_record + "ReadOnly "
                 End If
-                If fAttr = IO.FileAttributes.ReparsePoint Then
+                If (fAttr And IO.FileAttributes.ReparsePoint) <> 0 Then
                     current_csv_record = current_csv_record + "ReparsePoint "
                 End If
-                If fAttr = IO.FileAttributes.SparseFile Then
+                If (fAttr And IO.FileAttributes.SparseFile) <> 0 Then
                     current_csv_record = current_csv_record + "Sparse "
                 End If
-                If fAttr = IO.FileAttributes.System Then
+                If (fAttr And IO.FileAttributes.System) <> 0 Then
                     current_csv_record = current_csv_record + "System "
                 End If
-                If fAttr = IO.FileAttributes.Temporary Then
+                If (fAttr And IO.FileAttributes.Temporary) <> 0 Then
                     current_csv_record = current_csv_record + "Temporary "
                 End If
                 '********* End 04-23-2011
@@ -745,6 +747,8 @@ Module LogHandler
         Catch ex As Exception
             sDebugPrint("syslog_check -> SocketException -> General Exception: " & ex.ToString)
             Return False
+        Finally
+            pingSyslog.Close()
         End Try
 
         Return pingResult
@@ -945,6 +949,8 @@ Module LogHandler
 
                     sendB.Close()
 
+                Else
+                    sendB.Close()
                 End If
 
             ElseIf msgType = MessageType.system Then
@@ -1042,7 +1048,9 @@ Module LogHandler
         syslogPingTimer.Interval = syslogSignalLossCheckInterval
         ' The handler captures worker. System.Timers.Timer raises Elapsed on a thread-pool thread,
         ' so the handler runs off the scan thread. Interval is in milliseconds.
-        AddHandler syslogPingTimer.Elapsed, Function(sender As Object, e As System.Timers.ElapsedEventArgs) syslogPingTimerAction(worker)
+        If syslogPingHandler IsNot Nothing Then RemoveHandler syslogPingTimer.Elapsed, syslogPingHandler
+        syslogPingHandler = Function(sender As Object, e As System.Timers.ElapsedEventArgs) syslogPingTimerAction(worker)
+        AddHandler syslogPingTimer.Elapsed, syslogPingHandler
         syslogPingTimer.Start()
 
     End Sub
@@ -1078,7 +1086,7 @@ Module LogHandler
             While syslog_fail_buffer.Count > 0
 
                 Dim tmp = New syslog_message_struct(syslog_fail_buffer.Peek)
-                Dim gwug As Integer = syslog_send(tmp.msgType, tmp.filename, tmp.message, worker, False)
+                Dim gwug As Integer = syslog_send(tmp.msgType, tmp.filename, tmp.message, worker, True)
 
                 If gwug = 0 Then
                     syslog_fail_buffer.Dequeue()
