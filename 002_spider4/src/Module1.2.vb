@@ -249,8 +249,7 @@ Partial Module Module1
         Debug.Print("Checking if isAcceptableFile(" & pFile & ")")
         'check for zero-length files
         Try
-            ' If the length cannot be read, the catch does not set a result and checking goes on
-            ' with the later filters.
+            ' If the length cannot be read, the catch rejects the file.
             If FileLen(pFile) = 0 Then
                 Debug.WriteLine("skipping zero-length file")
                 If CBool(MyArgs(ArgOpts.debug)) Then
@@ -265,6 +264,8 @@ Partial Module Module1
                 WLogDebug("Error getting file length.")
             End If
             Debug.Print("Is NOT Acceptable File (" & pFile & "): exception in 0-length file check")
+            retbool = False
+            GoTo verboten
         End Try
 
         'check for min-size
@@ -349,29 +350,28 @@ Partial Module Module1
                     retbool = False
                     GoTo verboten
                 End If
-            Else
-                'check for device file
-                If (attribs And 64) <> 0 Then
-                    Debug.Print("Is NOT Acceptable File (" & pFile & "): File Attributes: Device")
-                    retbool = False
-                    GoTo verboten
-                End If
-                'check for directory
-                If (attribs And 16) <> 0 Then
-                    Debug.Print("Is NOT Acceptable File (" & pFile & "): File Attributes: Directory")
-                    retbool = False
-                    GoTo verboten
-                End If
-                'check for hidden
-                If (attribs And 2) <> 0 Then
-                    Debug.Print("Is NOT Acceptable File (" & pFile & "): File Attributes: Hidden")
-                    retbool = False
-                    GoTo verboten
-                End If
-                ' path is set only here. The path, extension and content-type filters below are
-                ' skipped while path is empty, and the last step returns False for an empty path.
-                path = pFile
             End If
+            'check for device file
+            If (attribs And 64) <> 0 Then
+                Debug.Print("Is NOT Acceptable File (" & pFile & "): File Attributes: Device")
+                retbool = False
+                GoTo verboten
+            End If
+            'check for directory
+            If (attribs And 16) <> 0 Then
+                Debug.Print("Is NOT Acceptable File (" & pFile & "): File Attributes: Directory")
+                retbool = False
+                GoTo verboten
+            End If
+            'check for hidden
+            If (attribs And 2) <> 0 Then
+                Debug.Print("Is NOT Acceptable File (" & pFile & "): File Attributes: Hidden")
+                retbool = False
+                GoTo verboten
+            End If
+            ' path is set only here. The path, extension and content-type filters below are
+            ' skipped while path is empty, and the last step returns False for an empty path.
+            path = pFile
         Catch ex As Exception
             Debug.WriteLine(ex.ToString)
             If CBool(MyArgs(ArgOpts.debug)) Then
@@ -459,7 +459,7 @@ Partial Module Module1
             If Ext2ContentType.ContainsKey(GetExtension(path).TrimStart(".")) Then
                 Dim myEnum As IDictionaryEnumerator = SkipContentRegex.GetEnumerator()
                 While myEnum.MoveNext
-                    If do_glob(path, SkipContentRegex(myEnum.Value)) Then
+                    If do_glob(Ext2ContentType(GetExtension(path).TrimStart(".")), SkipContentRegex(myEnum.Key)) Then
                         If CBool(MyArgs(ArgOpts.debug)) Then
                             WLogDebug("Skipping by MIME type: " & path)
                             Debug.Print("Skipping by MIME type: " & path)
@@ -536,14 +536,14 @@ verboten:
         Dim tu As String = "" 'timeunit
         ' Thresholds are in milliseconds. 500 gives "500 milliseconds", 1500 gives "1.5 seconds"
         ' and 90000 gives "1.5 minutes".
-        If SpiderRemoteLogHeartbeatInterval < 1000 Then
-            t = SpiderRemoteLogHeartbeatInterval.ToString
+        If interval < 1000 Then
+            t = interval.ToString
             tu = "milliseconds"
-        ElseIf SpiderRemoteLogHeartbeatInterval >= 1000 And SpiderRemoteLogHeartbeatInterval < 60000 Then
-            t = (SpiderRemoteLogHeartbeatInterval / 1000).ToString
+        ElseIf interval >= 1000 And interval < 60000 Then
+            t = (interval / 1000).ToString
             tu = "seconds"
-        ElseIf SpiderRemoteLogHeartbeatInterval >= 60000 Then
-            t = (SpiderRemoteLogHeartbeatInterval / 60000).ToString
+        ElseIf interval >= 60000 Then
+            t = (interval / 60000).ToString
             tu = "minutes"
         End If
         Return t & " " & tu
@@ -615,6 +615,9 @@ verboten:
             Next
         Catch ex As Exception
             Debug.Print("Exception in Cache_Types: " & ex.ToString)
+            If Not (myKey Is Nothing) Then
+                myKey.Close()
+            End If
             If CBool(MyArgs(ArgOpts.debug)) Then
                 WLogDebug("Error caching content-types: " & ex.ToString)
             End If
@@ -635,7 +638,7 @@ verboten:
             Dim MyKey As Microsoft.Win32.RegistryKey
             ' The extension is looked up in lower case with a leading dot. A registry error or an
             ' empty value both give "unavailable".
-            MyKey = ClassesRoot.CreateSubKey("\." & Extension.ToLower)
+            MyKey = ClassesRoot.OpenSubKey("\." & Extension.ToLower)
             Get_type = CType(MyKey.GetValue("Content Type", ""), String)
             MyKey.Close()
         Catch ex As Exception
