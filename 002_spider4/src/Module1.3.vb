@@ -400,11 +400,10 @@ Partial Public Module Module1
                 regexvalidatorextrastemp = RegKey.GetValue("RegexValidatorExtras", 0)
 
                 Debug.WriteLine("ADDING CUSTOM REGEX: " + regextemp)
-                ' A match result ends the whole loop, not only this entry, so later subkeys are
-                ' not loaded.
+                ' A match result skips only this entry; later subkeys are still loaded.
                 With RE_Custom_Start.CheckRAM(regextemp)
                     If .result = SearchResult.match Then
-                        Exit For
+                        Continue For
                     End If
                 End With
 
