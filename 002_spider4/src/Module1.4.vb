@@ -197,6 +197,7 @@ Partial Public Module Module1
             Dim keyHKLM As Microsoft.Win32.RegistryKey
             keyHKLM = Registry.LocalMachine.CreateSubKey("Software\AlmeNia\Spider4")
             keyHKLM.SetValue("UpdateURL", UpdateURL)
+            keyHKLM.Close()
         Catch ex As Exception
             MsgBox("It appears you do not have the necessary permissions to change the update URL", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
         End Try
@@ -310,9 +311,11 @@ Partial Public Module Module1
             If (NewConfig) Then
                 If (SpiderConfigLoc = ConfigLoc.HKCU) Then
                     key = Registry.CurrentUser.CreateSubKey("Software\AlmeNia\Spider4")
+                    key.Close()
                     key = Registry.CurrentUser.CreateSubKey("Software\AlmeNia\Spider4\SkipMIME")
                 Else
                     key = Registry.LocalMachine.CreateSubKey("Software\AlmeNia\Spider4")
+                    key.Close()
                     key = Registry.LocalMachine.CreateSubKey("Software\AlmeNia\Spider4\SkipMIME")
                 End If
                 key.Close()
@@ -352,9 +355,11 @@ Partial Public Module Module1
             If (NewConfig) Then
                 If (SpiderConfigLoc = ConfigLoc.HKCU) Then
                     key = Registry.CurrentUser.CreateSubKey("Software\AlmeNia\Spider4")
+                    key.Close()
                     key = Registry.CurrentUser.CreateSubKey("Software\AlmeNia\Spider4\Regexes")
                 Else
                     key = Registry.LocalMachine.CreateSubKey("Software\AlmeNia\Spider4")
+                    key.Close()
                     key = Registry.LocalMachine.CreateSubKey("Software\AlmeNia\Spider4\Regexes")
                 End If
                 key.Close()
@@ -376,6 +381,7 @@ Partial Public Module Module1
             PathUtil.paths2globs(SkipPaths, SkipPaths2Globs)
             Debug.WriteLine("new config established")
             ' Returning here leaves existing regex subkeys in place. See the note above.
+            key.Close()
             Return (True)
         End If
         Dim start_reg As Integer
@@ -502,17 +508,20 @@ Partial Public Module Module1
                     ' The file is reopened from the start, so the first line read earlier is
                     ' processed like the others.
                     oRead = IO.File.OpenText(pPath)
-                    While Not (oRead.Peek() = -1)
-                        curDir = oRead.ReadLine
+                    Try
+                        While Not (oRead.Peek() = -1)
+                            curDir = oRead.ReadLine
 
-                        If (IO.Directory.Exists(curDir)) Then
+                            If (IO.Directory.Exists(curDir)) Then
 
-                            pList.AddRange(IO.Directory.GetFileSystemEntries(curDir))
-                        Else 'If the directory is a file or does not exist (wrong slash?), add it only to the list
-                            pList.Add(curDir)
-                        End If
-                    End While
-                    oRead.Close()
+                                pList.AddRange(IO.Directory.GetFileSystemEntries(curDir))
+                            Else 'If the directory is a file or does not exist (wrong slash?), add it only to the list
+                                pList.Add(curDir)
+                            End If
+                        End While
+                    Finally
+                        oRead.Close()
+                    End Try
                     Debug.Print("oRead.closed")
                 End If
 
