@@ -18,8 +18,8 @@ Partial Public Module Module1
     ''' <summary>
     ''' Loads every setting from the file at path into the module-level fields. The order
     ''' matters: the skip-path and content-type lists must be filled before they are converted
-    ''' to globs at the end. If the date settings fail to parse, the method returns early, and
-    ''' none of the list, pattern or validator steps below it run.
+    ''' to globs at the end. If the date settings fail to parse, no date range is added, and
+    ''' the list, pattern and validator steps below it still run.
     ''' </summary>
     Sub read_XML_config(ByVal path As String)
         Dim str As String
@@ -176,9 +176,9 @@ Partial Public Module Module1
 
         Debug.WriteLine("about to load datematch")
 
-        ' Any failure in DateMatch, DateLo or DateHi returns from the whole method. The
-        ' extension lists, skip lists and search patterns then keep their earlier contents,
-        ' and the glob and type caches are not rebuilt.
+        ' Any failure in DateMatch, DateLo or DateHi skips adding the date range. The
+        ' extension lists, skip lists and search patterns below are still loaded, and the
+        ' glob and type caches are still rebuilt.
         Try
             datematch = Convert.ToInt32(ConfigOpt.GetOption("DateMatch"))
             Dim m As DateMatch = CType(datematch, spider4.DateMatch)
@@ -194,7 +194,7 @@ Partial Public Module Module1
             Match_Time.Add(datelo, datehi, m)
 
         Catch ex As Exception
-            Return
+            Debug.WriteLine("Exception: " & ex.ToString)
         End Try
 
         'reset all file extension lists
@@ -209,10 +209,10 @@ Partial Public Module Module1
 
         str = ConfigOpt.GetOption("TypesList")
         Debug.WriteLine("here")
-        ' String.Split always returns at least one element. An empty list or doubled spaces
-        ' therefore produce empty entries, not an empty array.
+        ' String.Split always returns at least one element, so an empty list is checked
+        ' directly. Doubled spaces still produce empty entries.
         search_exts = str.Split(CType(" ", Char()))
-        If search_exts.Length <= 0 Then
+        If search_exts.Length <= 0 OrElse str = String.Empty Then
             'We don't want that now, do we?  Default types list is better, no? as if weren't kludgey enough. :)
             search_exts = My.Resources.ScanExtsInitial.Split(CType(" ", Char()))
         End If
