@@ -29,7 +29,7 @@ Partial Public Module Module1
         If Directory.Exists(AppDataDir) Then
             If Not File.Exists(AppDataDir + "\entropy") Then
                 'Check for states. If they exist, we have old states.
-                If File.Exists(AppDataDir + "\State\*.ss*") Then
+                If Directory.Exists(AppDataDir + "\State") AndAlso Directory.GetFiles(AppDataDir + "\State", "*.ss*").Length > 0 Then
                     'Okay, we have no entropy, but we have states.
                     If File.Exists(AppPath + "\entropy") Then
                         'Copy entropy to datadir and warn the user.
@@ -192,7 +192,7 @@ Partial Public Module Module1
     'disallowed list for the domain of the URL
     Public Sub populate_robots(ByVal URL As String)
         Dim MyRequest As HttpWebRequest
-        Dim MyResponse As HttpWebResponse
+        Dim MyResponse As HttpWebResponse = Nothing
         Dim disallows As New ArrayList
         Dim checkURL As String = ""
         ' A malformed URL throws here, before the Try, so the caller gets the exception and no
@@ -267,6 +267,8 @@ Partial Public Module Module1
                         'Wildcard user-agent catchall found. Proceed to search and
                         'make the first line=prepare robots.
                         user_agent_applies = True
+                    Else
+                        user_agent_applies = False
                     End If
                 End If
                 'We need to check to see if we got a disallow line entry and if we did, does
@@ -296,6 +298,9 @@ Partial Public Module Module1
             MyResponse.Close()
         Catch ex As Exception
             System.Diagnostics.Debug.WriteLine("error pulling robots.txt: " + ex.ToString)
+            If MyResponse IsNot Nothing Then
+                MyResponse.Close()
+            End If
             ' On any failure the host gets an empty list, so check_robots finds an entry and
             ' allows every path.
             disallows.Clear()
@@ -317,7 +322,7 @@ Partial Public Module Module1
                 System.Diagnostics.Debug.WriteLine("robots denies access to all")
                 Return True
             End If
-            If URL.IndexOf(rulesmatch(i)) >= 0 Then
+            If Test_URL.PathAndQuery.StartsWith(CStr(rulesmatch(i))) Then
                 System.Diagnostics.Debug.WriteLine("robots.txt says to avoid: " + URL)
                 Return True
             End If
@@ -401,7 +406,7 @@ Partial Public Module Module1
         ' the caller carries on.
         Try
             File.SetLastAccessTime(pPath, toDate)
-            If Path.GetExtension(pPath) = "mdb" Then
+            If Path.GetExtension(pPath) = ".mdb" Then
                 File.SetLastWriteTime(pPath, toDate)
             End If
         Catch ex As Exception
@@ -623,9 +628,6 @@ Partial Public Module Module1
                             If curPattern.maxHitNum > 0 And Numhits >= curPattern.maxHitNum Then
                                 curPattern.maxHitsFlag = True
                             End If
-                            If curPattern.densitySample > 0 Then
-                                curPattern.densityChecked += 1
-                            End If
                         Else
                         End If
 
@@ -728,7 +730,7 @@ Partial Public Module Module1
             For Each curPattern As RegexEntry In curlist
                 If curPatternHits > 0 Or curPattern.weCheckingDensity Then
                     Dim subHitArr As ArrayList = SQL.getListOfHitswMatchTypesInFile(pPath, curItem.patternName)
-                    curPatternHitCount = curPatternHitCount + subHitArr.Count
+                    curPatternHitCount = subHitArr.Count
                 End If
             Next
             If curPatternHits > 0 Then
