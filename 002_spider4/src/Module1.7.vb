@@ -320,15 +320,15 @@ Partial Public Module Module1
                 Dim exts_reg_subkey As RegistryKey
 
                 exts_reg_key = Registry.ClassesRoot
-                ' If the extension has no key, OpenSubKey returns Nothing and the next line
-                ' throws; the same happens when the key has no default value. Either way the
-                ' exception is swallowed and type stays "".
+                ' If the extension has no key, OpenSubKey returns Nothing and the lookup below
+                ' throws; the exception is swallowed and type stays "". A key with no default
+                ' value gives "" and type also stays "".
                 exts_reg_subkey = exts_reg_key.OpenSubKey(exts, False)
 
                 Dim reg_value As String = ""
 
                 ' The default value of the extension key is used as it is.
-                reg_value = exts_reg_subkey.GetValue(Nothing).ToString
+                reg_value = exts_reg_subkey.GetValue(Nothing, "").ToString
                 exts_reg_subkey.Close()
                 exts_reg_key.Close()
 
