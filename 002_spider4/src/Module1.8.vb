@@ -501,7 +501,7 @@ Partial Module Module1
         End Sub
 
         Public Sub ClearArgOpt(ByVal Opt As ArgOpts)
-            PassedArgOpts = PassedArgOpts Xor Opt
+            PassedArgOpts = PassedArgOpts And Not Opt
         End Sub
 
         Default Public ReadOnly Property GetArgOpt(ByVal Opt As ArgOpts)
