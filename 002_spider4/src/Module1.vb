@@ -497,7 +497,7 @@ Partial Public Module Module1
         ' run with no "pid:" in its output gives "processName not found".
         whoLockDat = "error in whoLockDat" 'assume the best
         Try
-            Dim p As New System.Diagnostics.Process()
+            Using p As New System.Diagnostics.Process()
             ' Found through the working directory or PATH, since UseShellExecute is False and no
             ' folder is given.
             p.StartInfo.FileName = "handle.exe"
@@ -506,9 +506,9 @@ Partial Public Module Module1
             p.StartInfo.RedirectStandardOutput = True
             p.Start()
 
-            p.WaitForExit()
-
             Dim strOutput As String = p.StandardOutput.ReadToEnd()
+
+            p.WaitForExit()
             ' Takes the number after "pid:" in the handle.exe output. With several matches the
             ' last process found wins.
             Dim Pattern As String = "(?<=\s+pid:\s+)\b(\d+)\b(?=\s+)"
@@ -516,6 +516,7 @@ Partial Public Module Module1
             For Each m As Match In Regex.Matches(strOutput, Pattern)
                 whoLockDat = System.Diagnostics.Process.GetProcessById(Integer.Parse(m.Value)).ProcessName
             Next
+            End Using
         Catch ex As Exception
         End Try
     End Function
