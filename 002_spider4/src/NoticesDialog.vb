@@ -110,7 +110,9 @@ Public Class NoticesDialog
         ElseIf cmb_FileList.SelectedItem.ToString = str_NoNotices Then
             lst_Notices.Items.Clear()
             lst_Notices.Columns.Clear()
+            lst_Notices.Columns.Add("notice")
             lst_Notices.Items.Add("No Notices for these parameters")
+            lst_Notices.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
 
         Else
             Debug.Print("in SelectedValueChanged -> Else")
