@@ -63,33 +63,39 @@ Friend Class PluginAdmin
         Dim curDir As String = ""
 
         For Each curDir In dlist
-            ' One Try covers a whole folder, so an exception on one file skips the rest of that
-            ' folder, but later folders are still searched.
+            ' Each file has its own Try, so an exception on one file skips only that file, and the
+            ' rest of that folder and later folders are still searched.
             Try
                 For Each filename As String In System.IO.Directory.GetFiles(curDir, "*.splugin")
+                    Try
 
-                    sDebugPrint("PluginAdmin.GetValidPlugins Loop -> examining : " & filename)
+                        sDebugPrint("PluginAdmin.GetValidPlugins Loop -> examining : " & filename)
 
-                    Dim curAssem As Assembly = Assembly.LoadFrom(filename)
+                        Dim curAssem As Assembly = Assembly.LoadFrom(filename)
 
-                    ' The class must be named Spider_Plugin inside a namespace equal to the
-                    ' assembly name. If it is not found, IsAssignableFrom gets Nothing and returns
-                    ' False, so the file is skipped.
-                    Dim tObj As Type = curAssem.GetType(curAssem.GetName.Name & ".Spider_Plugin")
-                    Dim typeFound As Boolean = (GetType(SpiderPlugin).IsAssignableFrom(tObj))
-                    If typeFound = True Then
-                        ' CreateInstance needs a public parameterless constructor on the plugin
-                        ' class.
-                        Dim o As SpiderPlugin = Activator.CreateInstance(tObj)
+                        ' The class must be named Spider_Plugin inside a namespace equal to the
+                        ' assembly name. If it is not found, IsAssignableFrom gets Nothing and returns
+                        ' False, so the file is skipped.
+                        Dim tObj As Type = curAssem.GetType(curAssem.GetName.Name & ".Spider_Plugin")
+                        Dim typeFound As Boolean = (GetType(SpiderPlugin).IsAssignableFrom(tObj))
+                        If typeFound = True Then
+                            ' CreateInstance needs a public parameterless constructor on the plugin
+                            ' class.
+                            Dim o As SpiderPlugin = Activator.CreateInstance(tObj)
 
-                        Dim curContainer As New SpiderPluginInfo
-                        curContainer.filename = filename
-                        curContainer.extensions = o.extensions
-                        curContainer.Name = o.Name
-                        curContainer.objPlugin = o
-                        curContainer.description = o.description
-                        containerList.Add(curContainer)
-                    End If
+                            Dim curContainer As New SpiderPluginInfo
+                            curContainer.filename = filename
+                            curContainer.extensions = o.extensions
+                            curContainer.Name = o.Name
+                            curContainer.objPlugin = o
+                            curContainer.description = o.description
+                            containerList.Add(curContainer)
+                        End If
+                    Catch fileEx As Exception
+                        If CBool(MyArgs.Item(ArgOpts.debug)) Then
+                            WLogDebug("PluginAdmin.GetValidPlugins exception! : " & fileEx.ToString)
+                        End If
+                    End Try
                 Next
 
             Catch ex As Exception
