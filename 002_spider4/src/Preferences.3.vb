@@ -262,10 +262,12 @@ Partial Public Class Preferences
                         .Checked = searchpattern.patternEnabled
                     End With
                     listView_UnifiedPatternList.Items.Add(nuLVI)
+                ElseIf Not SystemPatternTools.SystemPatternReferenceBlock.ContainsKey(searchpattern.patternName) Then
+                    sDebugPrint("Preferences -> reset_interface: Non-Custom Pattern Name not found in SystemPatternReferenceBlock: [" & searchpattern.patternName & "]")
                 Else
                     ' The indexer is keyed by patternName, which must match a key in
-                    ' SystemPatternReferenceBlock. Otherwise the lookup throws into the Catch
-                    ' below.
+                    ' SystemPatternReferenceBlock. Names without a key are handled by the
+                    ' branch above.
                     Dim spd As SystemPatternTools.SystemPatternDefinitions = _
                                                         SystemPatternTools.SystemPatternReferenceBlock(searchpattern.patternName)
                     ' A negative index means no stub with that LongName exists.
