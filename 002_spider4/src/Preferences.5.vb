@@ -42,18 +42,23 @@ Partial Public Class Preferences
         If path = String.Empty Then
             Return
         End If
-        ' An existing target is wiped before anything is written. If the save below then fails,
-        ' the previous file is already gone.
-        If System.IO.File.Exists(path) Then
-            ' The user already confirmed the overwrite in the save dialog, so no further prompt is
-            ' shown here.
-            wipe(path, WipeTarget.File, WipeMethod.Delete, WipeWhenDone.Delete, True)
-        End If
+        ' The config is written to a temporary file beside the target first. An existing target
+        ' is wiped only once that write has succeeded.
+        Dim tmpPath As String = path + "." + Guid.NewGuid().ToString("N") + ".tmp"
         Try
             grab_interface()
 
-            Call save_XML_config(path)
+            Call save_XML_config(tmpPath)
+            If System.IO.File.Exists(path) Then
+                ' The user already confirmed the overwrite in the save dialog, so no further prompt is
+                ' shown here.
+                wipe(path, WipeTarget.File, WipeMethod.Delete, WipeWhenDone.Delete, True)
+            End If
+            System.IO.File.Move(tmpPath, path)
         Catch ex As Exception
+            If System.IO.File.Exists(tmpPath) AndAlso System.IO.File.Exists(path) Then
+                System.IO.File.Delete(tmpPath)
+            End If
             Debug.WriteLine("Exception: " + ex.ToString())
             MsgBox("Error writing XML file.", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
             Return
