@@ -42,6 +42,12 @@ Partial Public Class Preferences
                     MsgBox("Possible invalid regex. Please inspect your regex again to ensure it's well-formed.")
                     Exit Sub
                 End If
+
+                'check a validator is selected
+                If cmb_Unified_Validator.SelectedItem Is Nothing Then
+                    MsgBox("Please select a validator for this Search Pattern.")
+                    Exit Sub
+                End If
             End If
         End If
 
@@ -146,6 +152,10 @@ Partial Public Class Preferences
             If RE_EDIT = editState.EDIT Then
                 'set the associated *hidden/non-visible* LVI tag equal to 'eachNewSearchPattern'
                 listView_UnifiedPatternList.SelectedItems(0).Tag = newSearchObj
+                If newSearchObj.customPattern Then
+                    listView_UnifiedPatternList.SelectedItems(0).Name = "[Custom]: " & newSearchObj.patternName
+                    listView_UnifiedPatternList.SelectedItems(0).Text = "[Custom]: " & newSearchObj.patternName
+                End If
             ElseIf RE_EDIT = editState.NEWENTRY Then
                 'add a new string to the listView Items
                 Dim listViewHiddenSearchObj As New ListViewItem
@@ -300,6 +310,7 @@ Partial Public Class Preferences
     End Sub
 
     Private Sub cmd_Unified_ValidatorOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_Unified_ValidatorOptions.Click
+        If cmb_Unified_Validator.SelectedItem Is Nothing Then Exit Sub
         Dim thisSelectedItem As String = cmb_Unified_Validator.SelectedItem.ToString
         ' These two validator names must match the ones in
         ' cmb_Unified_Validator_SelectedValueChanged.
@@ -335,6 +346,7 @@ Partial Public Class Preferences
         If bloomDialogResult = Windows.Forms.DialogResult.OK Then
             bf_options = bloomForm.getBloomFilterOptions
         End If
+        bloomForm.Dispose()
         ' The file status is re-checked after the dialog whatever it returned.
         If BloomFilters.confirmBloomExists(txt_Unified_PatternName.Text) Then
             lbl_Unified_BloomFilterStatus.Text = "Bloom Filter File Confirmed!"
@@ -390,6 +402,7 @@ Partial Public Class Preferences
             'the regex list is stored in the regex group's tag
             If grp_Unified_Regex.Tag Is Nothing Then
                 lbl_Unified_TestResults_Regex.Text = "ERROR"
+                Exit Sub
             Else
                 ' Every regex entry must match for PASS. The result starts True and is combined
                 ' with And, so an empty list gives PASS.
@@ -429,7 +442,8 @@ Partial Public Class Preferences
             'this is a unified pattern by definition
             'for each regex in the regex group's tag, test the validator
             If grp_Unified_Regex.Tag Is Nothing Then
-                lbl_Unified_TestResults_Regex.Text = "ERROR"
+                lbl_Unified_TestResults_Validator.Text = "ERROR"
+                Exit Sub
             Else
                 thisTestPassed = True
                 Dim thisRegexList As ArrayList = CType(grp_Unified_Regex.Tag, ArrayList)
