@@ -43,6 +43,7 @@ Partial Class PrefixSelector
         '
         'cancel_button
         '
+        Me.cancel_button.CausesValidation = False
         Me.cancel_button.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cancel_button.Location = New System.Drawing.Point(204, 158)
         Me.cancel_button.Name = "cancel_button"
@@ -71,6 +72,7 @@ Partial Class PrefixSelector
         '
         'reset_areas
         '
+        Me.reset_areas.CausesValidation = False
         Me.reset_areas.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.reset_areas.Location = New System.Drawing.Point(114, 158)
         Me.reset_areas.Name = "reset_areas"

@@ -43,7 +43,7 @@ Public Class PrefixSelector
         Debug.WriteLine("validating low area: " + ssn_area_lo.Text)
 
         ' Each failed check sets the error icon and then throws, so the single Catch shows the
-        ' message box. e.Cancel is never set, so focus still moves on.
+        ' message box. The Catch also sets e.Cancel, so focus stays in the box.
         Try
             If ssn_area_lo.Text.Length = 0 Then
                 ErrorProvider1.SetError(ssn_area_lo, "Enter a three-digit SSN area")
@@ -65,6 +65,7 @@ Public Class PrefixSelector
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, My.Resources.OUR_NAME)
+            e.Cancel = True
         End Try
 
     End Sub
@@ -96,18 +97,28 @@ Public Class PrefixSelector
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, My.Resources.OUR_NAME)
+            e.Cancel = True
         End Try
 
     End Sub
 
     Private Sub close_button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles close_button.Click
-        local_SSNAreaLo = Convert.ToInt32(ssn_area_lo.Text)
-        local_SSNAreaHi = Convert.ToInt32(ssn_area_hi.Text)
-        ' Equal areas pass. Only a low above the high is rejected, for example 300 and 200.
-        If CInt(local_SSNAreaLo) > CInt(local_SSNAreaHi) Then
-            ErrorProvider1.SetError(ssn_area_hi, "Must be greater than low area")
-            Throw New Exception("High area must be greater than low area")
+        Dim area_lo As Integer
+        Dim area_hi As Integer
+        If Not Integer.TryParse(ssn_area_lo.Text, area_lo) OrElse Not Integer.TryParse(ssn_area_hi.Text, area_hi) Then
+            MsgBox("Please enter a numeric value", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
+            Me.DialogResult = DialogResult.None
+            Exit Sub
         End If
+        ' Equal areas pass. Only a low above the high is rejected, for example 300 and 200.
+        If area_lo > area_hi Then
+            ErrorProvider1.SetError(ssn_area_hi, "Must be greater than low area")
+            MsgBox("High area must be greater than low area", MsgBoxStyle.Critical, My.Resources.OUR_NAME)
+            Me.DialogResult = DialogResult.None
+            Exit Sub
+        End If
+        local_SSNAreaLo = area_lo
+        local_SSNAreaHi = area_hi
         Me.Close()
     End Sub
 
