@@ -40,6 +40,7 @@ Public Class ReScanDialog
         lbl_rescan_options.Text = "You can [Run the Scan Again] " & vbCrLf & "    (which will erase all collected data and scan anew with the previous settings)" & vbCrLf & vbCrLf & "Or wait until the above finishes and then perform an [Incremental Scan] " & vbCrLf & "    (only scan files marked as new, changed, or uncompleted)"
         ' Clear the results of any earlier search so the counts reflect only this run.
         Incrementals.Clear()
+        IncrNewFiles.Clear()
         IncrDeletedFiles.Clear()
 
         ' This must be True or ReportProgress throws InvalidOperationException. The designer sets
@@ -92,7 +93,7 @@ Public Class ReScanDialog
         Debug.Print("/*-/*-/*-/*/-*/*-/*-/*-/*-/*-/*-RUNWORKERCOMPLETED--PAST FIRST-POINT-ONE*/-/*-*/-/*-/*-/*-*/-/*-/*-/*-/*-/*-/*-")
         Dim changedDbfils As Long = (Incrementals.Count - numOfUnscannedFiles)
         If changedDbfils < 1 Then changedDbfils = 0
-        launchWizardTextMessage = launchWizardTextMessage & "There are " & Incrementals.Count & " changed files since the last scan." & vbCrLf
+        launchWizardTextMessage = launchWizardTextMessage & "There are " & changedDbfils & " changed files since the last scan." & vbCrLf
 
 
         launchWizardTextMessage = launchWizardTextMessage & "There are " & IncrNewFiles.Count & " new files since the last scan." & vbCrLf
