@@ -663,7 +663,7 @@ Module [SQL]
             Dim q As SQLiteCommand = cnnFP.CreateCommand
             q.CommandText = "INSERT or IGNORE into FP (type,dateadded,path,glob,SHA1) values (@TYPE,@DATE,@PATH,@GLOB,@HASH)"
             q.Parameters.AddWithValue("TYPE", HitType.FP.GetHashCode)
-            q.Parameters.AddWithValue("DATE", Now)
+            q.Parameters.AddWithValue("DATE", d_date_str)
             q.Parameters.AddWithValue("PATH", path.ToLower)
             q.Parameters.AddWithValue("GLOB", glob)
             q.Parameters.AddWithValue("HASH", md5hex)
@@ -1607,6 +1607,8 @@ Module [SQL]
             End While
             If cnt > 0 Then
                 Hit = True
+                sqlr.Close()
+                q.Dispose()
                 Return Hit
             End If
             sqlr.Close()
@@ -1650,6 +1652,8 @@ Module [SQL]
                     Dim sqlr As SQLiteDataReader = q.ExecuteReader(CommandBehavior.SequentialAccess)
                     While sqlr.Read
                         If GlobalIgnoreCompareBy = WhiteListCompare.PathOnly Then
+                            sqlr.Close()
+                            q.Dispose()
                             Return True
                         ElseIf GlobalIgnoreCompareBy = WhiteListCompare.PathAndHash Then
                             ' PathAndHash requires both a glob match and equal hashes. Other
@@ -1657,6 +1661,8 @@ Module [SQL]
                             Dim fin_hash As String = CType(sqlr(2), String)
                             Dim file_hash As String = grabFileHash(pPath)
                             If fin_hash = file_hash Then
+                                sqlr.Close()
+                                q.Dispose()
                                 Return True
                             End If ' checks that computational hash equals in_state_hash
                         End If ' checks if we're comparing just the path, hash or both before ignoring in a Fx state
@@ -2378,7 +2384,6 @@ Module [SQL]
         Else
             Try
                 cnn.Close()
-                cnn.Dispose()
             Catch ex As Exception
                 Debug.WriteLine("Error closing DB state: " & ex.ToString)
             End Try
@@ -2451,7 +2456,6 @@ Module [SQL]
         Else
             Try
                 cnn.Close()
-                cnn.Dispose()
             Catch ex As Exception
                 Debug.WriteLine("Error closing DB state: " & ex.ToString)
             End Try
@@ -3036,13 +3040,16 @@ Module [SQL]
         Debug.Print("wasFileScanned(" & pPath & ") - 01")
         Dim sqlr As SQLiteDataReader = q.ExecuteReader(CommandBehavior.SequentialAccess)
         Debug.Print("wasFileScanned(" & pPath & ") - 02")
-        If sqlr.HasRows Then
+        If sqlr.Read() Then
             Debug.Print("wasFileScanned(" & pPath & ") - 03")
-            Return True
+            OP = CType(sqlr(1), Long) <> 0
         Else
             Debug.Print("wasFileScanned(" & pPath & ") - 05")
-            Return False
+            OP = False
         End If
+        sqlr.Close()
+        q.Dispose()
+        Return OP
     End Function
     Public Function countAllFiles() As Long
 
@@ -3101,11 +3108,20 @@ Module [SQL]
 
         Return strHex
     End Function
+    Private Function getHitMatchType(ByVal hit As String) As MatchType
+        Dim q As SQLiteCommand = cnn.CreateCommand
+        q.CommandText = "SELECT matchtype FROM hits WHERE rowid=@rowid"
+        q.Parameters.AddWithValue("rowid", hit)
+        Dim o As Object = q.ExecuteScalar
+        q.Dispose()
+        If o Is Nothing OrElse IsDBNull(o) Then Return MatchType.cleared
+        Return CType(CInt(o), MatchType)
+    End Function
     Public Function GetHitType(ByVal path As String, ByVal hit As String) As String
         Dim cue As String = ""
         Dim ss As String = ""
         Dim context As String = ""
-        Dim MT As MatchType = Huh(path, hit, cue, context)
+        Dim MT As MatchType = getHitMatchType(hit)
 
         Select Case MT
             Case MatchType.CCN
