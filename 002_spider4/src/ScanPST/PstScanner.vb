@@ -16,7 +16,7 @@ Class PstScanner
     Shared session As IMAPISession
     Shared isConnected As Boolean
 
-    Sub New()
+    Shared Sub New()
         isConnected = False
     End Sub
 
@@ -43,7 +43,9 @@ Class PstScanner
     ''' </summary>
     Public Sub Disconnect_MAPI()
         If isConnected Then
-            session.Dispose()
+            If session IsNot Nothing Then session.Dispose()
+            session = Nothing
+            isConnected = False
             MAPI.Uninitialize()
         End If
     End Sub
@@ -95,9 +97,10 @@ Class PstScanner
             If CBool(Module1.MyArgs(ArgOpts.debug)) = True Then
                 LogHandler.WLogDebug("CreateProfile exception: " + ex.ToString())
             End If
-            adm.Dispose()
+            If adm IsNot Nothing Then adm.Dispose()
+            If rServices IsNot Nothing Then rServices.Dispose()
+            If msa IsNot Nothing Then msa.Dispose()
             Call Disconnect_MAPI()
-            rServices.Dispose()
             Return -1
         End Try
         Return 0
@@ -130,7 +133,7 @@ Class PstScanner
 
             ' Both the entry ID and the display name must have been read as the expected types
             ' before the store can be opened.
-            If sdisplayname.Length = 0 OrElse es Is Nothing Then Throw New Exception("Error PST Props")
+            If String.IsNullOrEmpty(sdisplayname) OrElse es Is Nothing Then Throw New Exception("Error PST Props")
             session.OpenMsgStore(_Handle, es, Guid.Empty, 0, st)
             ' Get Store info
             Dim msProps(0) As Tags
@@ -160,7 +163,8 @@ Class PstScanner
         Catch ex As Exception
             sErr = "ReadPST() failed with the following Error: " + ex.Message
             Debug.Print(sErr)
-            rStores.Dispose()
+            If st IsNot Nothing Then st.Dispose()
+            If rStores IsNot Nothing Then rStores.Dispose()
             Return -1
         End Try
         Return 0
@@ -171,6 +175,8 @@ Class PstScanner
     ''' </summary>
     Public Function iterate(ByVal store As IMsgStore, ByVal Eid As ENTRYID, ByRef sError As String, ByVal sPstPath As String, ByRef foo As ArrayList, ByRef worker As System.ComponentModel.BackgroundWorker, ByVal ed As System.ComponentModel.DoWorkEventArgs) As Integer
         sError = ""
+        Dim folder As IMAPIFolder = Nothing
+        Dim rFolders As IMAPITable = Nothing
         Try
             Dim msgType As MAPI.TYPE
             Dim vals As MapiTypes.Value(,)
@@ -183,7 +189,6 @@ Class PstScanner
             End If
 
             Dim folderProps As IUnknown
-            Dim folder As IMAPIFolder
             folder = mapiBase
 
             folder.OpenProperty(PR_CONTAINER_HIERARCHY, IMAPITable.IID, _
@@ -193,7 +198,6 @@ Class PstScanner
                 Throw New Exception("Root folder table is null")
             End If
 
-            Dim rFolders As IMAPITable
             rFolders = folderProps
 
             ' Need to select table columns before iterating
@@ -238,6 +242,8 @@ Class PstScanner
         Catch ex As Exception
             sError = ex.Message
             Debug.Print("ITERATE exception: " + sError)
+            If rFolders IsNot Nothing Then rFolders.Dispose()
+            If folder IsNot Nothing Then folder.Dispose()
             Return -1
 
         End Try
@@ -371,6 +377,7 @@ Class PstScanner
                                     sFrom = X4U.OutlookX.X4UMapi.GetMessageBody(item.MAPIOBJECT)
                                 Catch ex As Exception
                                     Debug.Print("X4UMAPI EXception: " + ex.ToString)
+                                    sFrom = ""
                                 End Try
                                 Dim attchTemp As String
                                 attchTemp = Path.GetTempPath + "spidattch\"
@@ -462,13 +469,13 @@ Class PstScanner
         Catch ex As Exception
             Debug.Print("SearchEntries exception: " + ex.ToString)
             sErr = ex.Message
-            fold.Dispose()
+            If fold IsNot Nothing Then fold.Dispose()
             Return -1
         Finally
             ' Runs on both the success and failure paths, so the folder object and contents table
             ' are always released.
-            rData.Dispose()
-            table.Dispose()
+            If rData IsNot Nothing Then rData.Dispose()
+            If table IsNot Nothing Then table.Dispose()
         End Try
 
         Return 0
