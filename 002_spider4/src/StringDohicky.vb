@@ -166,7 +166,7 @@ Module StringDohicky
 
             ' this code gets the bytes from a file with FileStream
             Using fs As New System.IO.FileStream(fileName,
-              System.IO.FileMode.Open)
+              System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
                 Dim binaryReader As New System.IO.BinaryReader(fs)
                 ' CInt throws for files over 2 GB.
                 Dim bytes() As Byte = _
