@@ -259,6 +259,17 @@ Public Class ScanningTests
         Assert.Equal(expected, ssns & " SSN, " & hits.Count - ssns & " card, minimum " & If(Module1.areAllFileMinsMet(p), "met", "not met"))
     End Sub
 
+    ' The card pattern runs two regexes; its one card number still counts once against a minimum of two.
+    <Fact>
+    Public Sub AMinimumCountsEachHitOnceThoughThePatternRunsSeveralRegexes()
+        NewScan()
+        Module1.searchPatternHolder.List.Cast(Of Module1.searchPatternDesc).Single(Function(s) s.patternName = "SYSPAT_CCN").minHitNum = 2
+        Dim p As String = Write("card.txt", "Card " & CCN & vbLf)
+        Module1.searchPatternHolder.resetMaxFlags()
+        Assert.Single(FileTypeScanners.Delegate_File_Ext(p, idle, Nothing))
+        Assert.False(Module1.areAllFileMinsMet(p))
+    End Sub
+
     <Theory>
     <InlineData("empty", False)>
     <InlineData("below the minimum size", False)>
@@ -363,6 +374,28 @@ Public Class ScanningTests
             WaitForScanEnd(main)
             Assert.Equal(1L, Scanned())
             Assert.False(main.button_DetailView.Enabled Or main.DetailViewToolStripMenuItem.Enabled)
+        End Using
+    End Sub
+
+    ' 120 hits in one of two files: forward to the third page, then back shows hits 51 to 100 again.
+    <Fact>
+    Public Sub ListViewPagesBackToThePageBefore()
+        Write("many.txt", String.Join(vbLf, Enumerable.Range(1, 120).Select(Function(i) New String("x"c, i) & " " & SSN)))
+        Write("one.txt", TEXT)
+        Module1.StartDir = data
+        Using main As Form1 = NewMain()
+            main.toolstrip_run.PerformClick()
+            WaitForScanEnd(main)
+            Using view As New DetailViewForm(Path.Combine(data, "many.txt"))
+                view.Show()
+                Dim page As Func(Of String) = Function() String.Join(",", view.ListView1.Items.Cast(Of ListViewItem).Select(Function(r) r.Text))
+                view.button_NextPage.PerformClick()
+                Dim second As String = page()
+                view.button_NextPage.PerformClick()
+                view.button_PrevPage.PerformClick()
+                Assert.Equal("Showing 51 to 100 out of 120 hits", view.Label1.Text)
+                Assert.Equal(second, page())
+            End Using
         End Using
     End Sub
 

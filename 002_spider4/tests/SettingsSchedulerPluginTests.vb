@@ -88,6 +88,12 @@ Public Class SettingsSchedulerPluginTests
         ' Patterns left unchecked in the list stay off; the checked ones stay on.
         Assert.DoesNotContain(Module1.searchPatternHolder.List, Function(p) p.patternName = "SYSPAT_NINO" And p.patternEnabled)
         Assert.Contains(Module1.searchPatternHolder.List, Function(p) p.patternName = "SYSPAT_SSN" And p.patternEnabled)
+
+        ' A date the settings cannot read leaves the range out; the rest is still read.
+        File.WriteAllText(cfg, Text.RegularExpressions.Regex.Replace(File.ReadAllText(cfg), "<DateLo>[^<]*</DateLo>", "<DateLo>not a date</DateLo>"))
+        Module1.factory_config()
+        Module1.read_XML_config(cfg)
+        Assert.True(Module1.SkipPaths.ContainsKey(skipDir))
     End Sub
 
     <Fact>
