@@ -1005,8 +1005,8 @@ Module [SQL]
             Dim pHitCountMax As Integer = CType(sqlr(8), Integer)
             Dim pHitCountGreedy As Boolean = CType(sqlr(9), Boolean)
             Dim pDensitySample As Integer = CType(sqlr(10), Integer)
-            Dim pDensityHitsMin As Integer = CType(sqlr(12), Integer)
-            Dim pDensityGreedy As Boolean = CType(sqlr(13), Boolean)
+            Dim pDensityGreedy As Integer = CType(sqlr(12), Integer)
+            Dim pUseBloom As Boolean = CType(sqlr(13), Boolean)
             Dim pBloomFilterFileName As String = CType(sqlr(14), String)
             Dim bNoPunctuation As Boolean = CType(sqlr(15), Boolean)
             Dim bNoWhiteSpace As Boolean = CType(sqlr(16), Boolean)
@@ -1027,9 +1027,9 @@ Module [SQL]
             If bCustom = True Then
                 Dim validator As Validator = CType(r_Validator, Validator)
                 Dim validatorExtra As ValidatorExtras = CType(r_ValidatorExtra, ValidatorExtras)
-                Dim rnew As RegexEntry = New RegexEntry(Nothing, r_String, patternName, validator, validatorExtra, System.Text.RegularExpressions.RegexOptions.None, pHitCountMin, pHitCountMax, pHitCountGreedy, pDensitySample, -1, pDensityHitsMin, pDensityGreedy, bf)
+                Dim rnew As RegexEntry = New RegexEntry(Nothing, r_String, patternName, validator, validatorExtra, System.Text.RegularExpressions.RegexOptions.None, pHitCountMin, pHitCountMax, pHitCountGreedy, pDensitySample, -1, pDensityGreedy, pUseBloom, bf)
                 regexAL.Add(rnew)
-                searchPatternHolder.addPattern(New searchPatternDesc(patternName, bCustom, regexAL, pHitCountMin, pHitCountMax, pHitCountGreedy, pDensitySample, pDensityHitsMin, pDensityGreedy, bf, b_reqWordBreaks, bEnabled))
+                searchPatternHolder.addPattern(New searchPatternDesc(patternName, bCustom, regexAL, pHitCountMin, pHitCountMax, pHitCountGreedy, pDensitySample, pDensityGreedy, pUseBloom, bf, b_reqWordBreaks, bEnabled))
 
 
             Else
@@ -1037,7 +1037,7 @@ Module [SQL]
                 ' Loading continues with the next pattern.
                 If SystemPatternTools.isValidSystemPatternShortCode(patternName) Then
                     Dim sysPattern As SystemPatternTools.SystemPatternDefinitions = SystemPatternTools.SystemPatternReferenceBlock(patternName)
-                    searchPatternHolder.addPattern(New searchPatternDesc(sysPattern, pHitCountMin, pHitCountMax, pHitCountGreedy, pDensitySample, pDensityHitsMin, pDensityGreedy, bf, b_reqWordBreaks, bEnabled))
+                    searchPatternHolder.addPattern(New searchPatternDesc(sysPattern, pHitCountMin, pHitCountMax, pHitCountGreedy, pDensitySample, pDensityGreedy, pUseBloom, bf, b_reqWordBreaks, bEnabled))
                 Else
                     sDebugPrint("GetConfig -> PatternName: " & patternName & " is listed as a System Pattern but contains and Invalid ShortCode. Continuing to next Search Pattern.")
                     notice_send(MessageType.system, "", "GetConfig -> PatternName: " & patternName & " is listed as a System Pattern but contains and Invalid ShortCode. Continuing to next Search Pattern.", False, Nothing)
