@@ -1086,9 +1086,9 @@ Module LogHandler
             While syslog_fail_buffer.Count > 0
 
                 Dim tmp = New syslog_message_struct(syslog_fail_buffer.Peek)
-                Dim gwug As Integer = syslog_send(tmp.msgType, tmp.filename, tmp.message, worker, True)
+                Dim sendResult As Integer = syslog_send(tmp.msgType, tmp.filename, tmp.message, worker, True)
 
-                If gwug = 0 Then
+                If sendResult = 0 Then
                     syslog_fail_buffer.Dequeue()
                 Else
                     Exit While

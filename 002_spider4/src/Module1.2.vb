@@ -583,7 +583,7 @@ verboten:
         Try
             myKey = ClassesRoot.CreateSubKey("\")
             Dim contenttype As String
-            Dim blahblah As String
+            Dim registryContentType As String
             ' GetSubKeyNames is evaluated once before the loop. That lets the root handle be
             ' closed on the first pass and myKey be reused for each extension key.
             For Each s As String In myKey.GetSubKeyNames
@@ -594,12 +594,12 @@ verboten:
                     myKey = ClassesRoot.OpenSubKey("\" & s)
 
                     If Not (myKey Is Nothing) Then
-                        blahblah = CType(myKey.GetValue("Content Type", "unavailable"), String)
+                        registryContentType = CType(myKey.GetValue("Content Type", "unavailable"), String)
                     Else
                         sDebugPrint("CacheTypes -> SubKey Not Found -> " & s)
                         Continue For
                     End If
-                    contenttype = blahblah
+                    contenttype = registryContentType
                     ' An empty Content Type is turned into "unavailable", so it is left out of the
                     ' cache like a missing one.
                     If contenttype = String.Empty Then

@@ -691,22 +691,22 @@ Partial Public Module Module1
     Public Function whyWeDitchin() As RegexEntry
         ' The built-in list is searched before the custom list. The first entry marked done is
         ' returned, or Nothing if none is. Both list heads must be set.
-        Dim wetakeashit As RegexEntry = RE_Start.Head
+        Dim doneEntry As RegexEntry = RE_Start.Head
         'First we check what sort of REs we have in real time.
-        While Not wetakeashit Is Nothing
-            If wetakeashit.yoWeDone Then
-                Return wetakeashit
+        While Not doneEntry Is Nothing
+            If doneEntry.yoWeDone Then
+                Return doneEntry
             Else
-                wetakeashit = wetakeashit.NextItem
+                doneEntry = doneEntry.NextItem
             End If
         End While
 
-        wetakeashit = RE_Custom_Start.Head
-        While Not wetakeashit Is Nothing
-            If wetakeashit.yoWeDone Then
-                Return wetakeashit
+        doneEntry = RE_Custom_Start.Head
+        While Not doneEntry Is Nothing
+            If doneEntry.yoWeDone Then
+                Return doneEntry
             Else
-                wetakeashit = wetakeashit.NextItem
+                doneEntry = doneEntry.NextItem
             End If
         End While
         Return Nothing

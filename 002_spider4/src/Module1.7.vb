@@ -354,7 +354,7 @@ Partial Public Module Module1
             If SpiderCopyScanDB Then
                 sDebugPrint("closingState -> About to CopySS3 to: " & SpiderCopyScanDBFolder)
 
-                Dim the_ss3_filename_dirssef As String = Path.GetFileName(StateFileName)
+                Dim ss3FileName As String = Path.GetFileName(StateFileName)
                 Dim final_ss3_to_dir As String = SpiderCopyScanDBFolder
                 If Not String.IsNullOrEmpty(final_ss3_to_dir) Then
                     Try
@@ -362,7 +362,7 @@ Partial Public Module Module1
                         ' is printed and the closing steps below still run. The copy is taken
                         ' before any branch below closes the connection or calls
                         ' SQL.nuke_state_file.
-                        File.Copy(StateFileName, final_ss3_to_dir & "\" & the_ss3_filename_dirssef)
+                        File.Copy(StateFileName, final_ss3_to_dir & "\" & ss3FileName)
                     Catch ex As Exception
                         Debug.Print("Exception in closingState() -> SpiderCopyScanDB:" & ex.ToString)
                     End Try

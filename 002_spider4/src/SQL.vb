@@ -104,11 +104,11 @@ Module [SQL]
                     f2save.RestoreDirectory = True
                     f2save.Title = "Save As"
                     f2save.FileName = saveScanName
-                    Dim dgroo = f2save.ShowDialog
+                    Dim saveDialogResult = f2save.ShowDialog
 
                     ' Cancelling the Save As dialog counts as not saving, and the working file is
                     ' wiped.
-                    If dgroo = DialogResult.Abort Or dgroo = DialogResult.Cancel Then
+                    If saveDialogResult = DialogResult.Abort Or saveDialogResult = DialogResult.Cancel Then
                         ' Let's wipe the current state file and just be done with it ..
                         Try
                             wipe(Trim(StateFileName), WipeTarget.File, WipeMethod.DoD_7Pass, WipeWhenDone.Delete, False)
