@@ -409,7 +409,6 @@ Partial Public Module Module1
                         ' created from the command line. The connection is closed and
                         ' SQL.nuke_state_file is not called.
                         Debug.Print("loadedStateFile = " & loadedStateFile & " / recoveredStateFile = " & recoveredStatefile & "/ spiderRunUnattended = " & MyArgs.RunUnattended & "/copyScanDB = " & SpiderCopyScanDB & "/deleteTempSS3 = " & SpiderAlwaysWipeTempSS3)
-                        ' this is an option if #1939is fixed
                         cnn.Close()
                         cnn.Dispose()
                         cnn = Nothing
