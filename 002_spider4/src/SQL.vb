@@ -3118,9 +3118,7 @@ Module [SQL]
         Return CType(CInt(o), MatchType)
     End Function
     Public Function GetHitType(ByVal path As String, ByVal hit As String) As String
-        Dim cue As String = ""
         Dim ss As String = ""
-        Dim context As String = ""
         Dim MT As MatchType = getHitMatchType(hit)
 
         Select Case MT
