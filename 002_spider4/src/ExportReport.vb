@@ -133,10 +133,11 @@ Public Class ExportReport
             .Multiselect = True
             .Title = "Select scan state file(s)"
         End With
-        ReportSourceFiles.Clear()
         Dim res As DialogResult = ofd.ShowDialog()
+        ' Cancel keeps the files chosen before.
         If res = Windows.Forms.DialogResult.Abort Or res = Windows.Forms.DialogResult.Cancel Then Exit Sub
 
+        ReportSourceFiles.Clear()
         ReportSourceFiles.AddRange(ofd.FileNames)
         ' The "|" joined text is what source_file_select_TextChanged splits and validates.
         source_file_select.Text = Module1.arrayToStringList(ReportSourceFiles, "|"c)

@@ -220,12 +220,14 @@ Public Class FPEditor
             mycommand.Dispose()
         Catch e As Exception
             Debug.Print("loadFPFrom Exception: " & e.ToString)
-            FPTreeView.Nodes.Insert(1, "Unable to load data from FP database")
+            ' Mono's Insert throws past the end, so an empty list takes the note at 0.
+            FPTreeView.Nodes.Insert(Math.Min(1, FPTreeView.Nodes.Count), "Unable to load data from FP database")
             errorcode = True
         End Try
 
         ' The handle is closed after every read, so no file stays open while the form is idle.
-        ActiveHandle.Close()
+        ' createFPhandle gives Nothing for a file it cannot open, as when its keyfile is gone.
+        If ActiveHandle IsNot Nothing Then ActiveHandle.Close()
 
         If islocked > 0 Then
             MsgBox("File is open in another application and is locked to writing.", MsgBoxStyle.Information, My.Resources.OUR_NAME)
@@ -377,7 +379,11 @@ Public Class FPEditor
                 myreader.Close()
                 mycommand.Dispose()
             Catch ex As Exception
-
+                ' A file that cannot be read as an FP database is reported, and the list loaded
+                ' before is shown again.
+                MsgBox("Unable to load data from FP database", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
+                loadFPFrom(loadedFP)
+                Return
             End Try
 
         Next
@@ -611,12 +617,15 @@ Public Class FPEditor
         End With
         result = savedialog.ShowDialog
         If result = Windows.Forms.DialogResult.Abort Or result = Windows.Forms.DialogResult.Cancel Or result = Windows.Forms.DialogResult.No Then
+            ' The merged tables are dropped, and the list loaded before is shown again.
+            loadFPFrom(loadedFP)
             Exit Sub
         End If
         destfilename = savedialog.FileName
         Debug.WriteLine("Overwriting: " & destfilename)
         If Path.GetExtension(destfilename).ToLower = ".ss3" Then
             MsgBox("Cannot currently update the FP list in a session file.  Select an FP collect (.ssfp) instead.", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
+            loadFPFrom(loadedFP)
             Exit Sub
         End If
         If IO.File.Exists(destfilename) Then
@@ -656,12 +665,14 @@ Public Class FPEditor
             sqlcommand.ExecuteNonQuery()
         Next
         sqlcommand.Dispose()
-        ' The merged tables are shown after the write, but loadedFP and the label still name the
-        ' file loaded before the merge.
+        ' The merged tables are shown after the write, and loadedFP and the label name the new
+        ' file.
         FPTreeView.Nodes.Clear()
         CurrentState = FPEditorState.FalsePositives
         FPMKToggle.Text = "Must Keep"
         LoadList()
+        loadedFP = destfilename
+        labelFPdb()
         Me.Cursor = Cursors.Default
         cnnFP.Close()
         MsgBox(lockedcnt.ToString & " paths added to new FP/MK list", MsgBoxStyle.Information, My.Resources.OUR_NAME)
@@ -676,8 +687,12 @@ Public Class FPEditor
             If result = MsgBoxResult.Yes Then
                 SaveCurrentToolStripMenuItem_Click(sender, e)
             ElseIf result = MsgBoxResult.Cancel Then
+                ' While the form is closing, Cancel keeps it open.
+                If TypeOf e Is FormClosingEventArgs Then CType(e, FormClosingEventArgs).Cancel = True
                 Return
             End If
+            ' The question is answered, so the closing that follows does not ask it again.
+            NoAction = True
         End If
 
 
@@ -689,7 +704,7 @@ Public Class FPEditor
             Debug.WriteLine("Exit exception: " & ex.ToString)
         End Try
 
-        Me.Close()
+        If Not TypeOf e Is FormClosingEventArgs Then Me.Close()
 
     End Sub
 
@@ -716,6 +731,7 @@ Public Class FPEditor
     ''' </summary>
     Private Sub edit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Edit.Click
         Dim selected As TreeNode = FPTreeView.SelectedNode
+        If selected Is Nothing Then Exit Sub
         Dim path As String = selected.Text
         Dim newpath As String = ""
         Dim hash As String
@@ -752,6 +768,7 @@ Public Class FPEditor
         DropPath(path)
         AddPath(newpath, dt, hash)
         StateChange = True
+        NoAction = False
     End Sub
 
     ''' <summary>
@@ -921,14 +938,15 @@ Public Class FPEditor
     End Sub
 
     Private Sub radio_FP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radio_FP.CheckedChanged
-        If radio_FP.Checked Then
+        ' The toggle runs only when the other list is shown, as after a load that reset the view.
+        If radio_FP.Checked And CurrentState <> FPEditorState.FalsePositives Then
             toggleFPMK()
         End If
     End Sub
 
     Private Sub radio_MK_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radio_MK.CheckedChanged
 
-        If radio_MK.Checked Then
+        If radio_MK.Checked And CurrentState <> FPEditorState.MustKeep Then
             toggleFPMK()
         End If
 
@@ -941,7 +959,7 @@ Public Class FPEditor
     End Sub
 
 
-    Private Sub FPEditor_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FPEditor_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ExitToolStripMenuItem_Click(sender, e)
     End Sub
 
@@ -1073,6 +1091,15 @@ Public Class FPEditor
     End Sub
 
     Private Sub LoadDefaultFPdbToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadDefaultFPdbToolStripMenuItem.Click
+        ' As in Load, unsaved changes are offered for saving first.
+        If NoAction = False Then
+            Dim result As MsgBoxResult = MsgBox("Do you want to save the changes you've made to " & System.IO.Path.GetFileName(loadedFP) & "?", MsgBoxStyle.YesNoCancel, "Save changes?")
+            If result = MsgBoxResult.Yes Then
+                SaveToolStripMenuItem_Click(sender, e)
+            ElseIf result = MsgBoxResult.Cancel Then
+                Return
+            End If
+        End If
 
         FileList.Clear()
         FileList.Add(localFP)
@@ -1210,6 +1237,11 @@ Public Class FPEditor
 
         destfilename = loadedFP
         Debug.WriteLine("Overwriting: " & destfilename)
+        ' As in Save As, a session file (.ss3) is refused before any wipe.
+        If Path.GetExtension(destfilename).ToLower = ".ss3" Then
+            MsgBox("Cannot currently update the FP list in a session file.  Select an FP collect (.ssfp) instead.", MsgBoxStyle.Exclamation, My.Resources.OUR_NAME)
+            Exit Sub
+        End If
         If IO.File.Exists(destfilename) Then
             Module2.wipe(destfilename, WipeTarget.File, WipeMethod.Overwrite_with_nulls, WipeWhenDone.Delete, True)
         End If

@@ -359,11 +359,15 @@ Partial Public Module Module1
             href = ""
             foo.Trim()
             If foo <> String.Empty Then
-                ' Only links that do not start with #, / or ? go any further. Links starting with
+                ' Only links that do not start with # or ? go any further. Links starting with
                 ' those characters add nothing to the result.
-                If foo.Substring(0, 1) <> "#" And foo.Substring(0, 1) <> "/" And foo.Substring(0, 1) <> "?" Then
+                If foo.Substring(0, 1) <> "#" And foo.Substring(0, 1) <> "?" Then
                     If foo.StartsWith("http:") Or foo.StartsWith("https:") Then
                         href = foo
+                    ElseIf foo.StartsWith("/") Then
+                        ' One leading slash is from the site's root, two from the scheme (4a, 4b).
+                        Dim rooted As Uri = Nothing
+                        If Uri.TryCreate(New Uri(currbase), foo, rooted) Then href = rooted.AbsoluteUri
                     ElseIf foo.StartsWith(currhost) Then
                         href = "http://" + foo
                     ElseIf foo.StartsWith("file://") Or foo.StartsWith("ftp://") Then

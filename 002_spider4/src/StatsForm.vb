@@ -155,7 +155,13 @@ Public Class StatsForm
 
         If e.KeyChar = Chr(13) Then
             e.Handled = True
-            limitListNum = txt_Limit.Text
+            Dim n As Integer
+            ' An empty box or 0 keeps the number of files per page it had.
+            If Not Integer.TryParse(txt_Limit.Text, n) Or n < 1 Then
+                txt_Limit.Text = limitListNum
+                Return
+            End If
+            limitListNum = n
             ' Paging goes back to page 1 because the old page number may be past the new last
             ' page.
             currentPageNum = 1
@@ -258,6 +264,7 @@ Public Class StatsForm
                 MsgBox("Exception writing to file!")
                 Debug.Print(ex.ToString)
                 m_fileWriter.Close()
+                Return
             End Try
 
             m_fileWriter.Close()
@@ -309,12 +316,16 @@ Public Class StatsForm
         If e.KeyChar = Chr(13) Then
             e.Handled = True
             Dim m As Integer
-            m = Integer.Parse(txt_PageCurrent.Text)
+            Integer.TryParse(txt_PageCurrent.Text, m)
             ' A page past the end is clamped to the last page, so typing 9 with 3 pages loads page
-            ' 3.
+            ' 3. An empty box or 0 loads page 1.
             If m > maxPages Then
                 txt_PageCurrent.Text = maxPages
                 m = maxPages
+            End If
+            If m < 1 Then
+                txt_PageCurrent.Text = 1
+                m = 1
             End If
             currentPageNum = m
             loadFileResults()

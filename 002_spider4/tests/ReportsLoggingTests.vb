@@ -104,6 +104,13 @@ Public Class ReportsLoggingTests
             ' Saved results, the scan typed as its path; then the output file typed too.
             wiz.RadioButton2.Checked = True
             wiz.source_file_select.Text = db
+            ' The file dialog opened again and cancelled keeps the source chosen.
+            Using t As New Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList.ForEach(Sub(x) x.Close())
+                t.Start()
+                wiz.source_file_select_button.PerformClick()
+            End Using
+            Assert.Equal({db}, ReportSourceFiles.Cast(Of String).ToArray())
             ClickNext(wiz.ReportWizard)
             wiz.dest_file_select.Text = outFile
             ' Back from the output page and on again: both pages keep their values and Next.
@@ -243,6 +250,16 @@ Public Class ReportsLoggingTests
             Assert.False(f.button_NextPage.Enabled)
             f.button_PrevPage.PerformClick()
             Assert.Equal("1", f.txt_PageCurrent.Text)
+            ' Enter on an empty box or 0 keeps 50 files a page, and goes to page 1.
+            Dim enter = Sub(box As TextBox) GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(ChrW(13))})
+            For Each typed As String In {"", "0"}
+                f.txt_Limit.Text = typed
+                enter(f.txt_Limit)
+                Assert.Equal("Of 2", f.lbl_PageOf.Text)
+                f.txt_PageCurrent.Text = typed
+                enter(f.txt_PageCurrent)
+                Assert.Equal("1", f.txt_PageCurrent.Text)
+            Next
             f.button_Export.PerformClick()
         End Using
         answer.Dispose()

@@ -69,7 +69,7 @@ Public Class ScanDatabaseTests
 
     ' Answers the dialogs the program opens modally: a file chooser gets file, a list of rows is
     ' checked, a message is recorded in seen and answered Yes or OK.
-    Private Shared Function Answer(file As String, seen As List(Of String)) As System.Windows.Forms.Timer
+    Private Shared Function Answer(file As String, seen As List(Of String), Optional button As String = "Yes") As System.Windows.Forms.Timer
         Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -89,7 +89,7 @@ Public Class ScanDatabaseTests
                                        Next
                                    End If
                                    Dim buttons As List(Of Button) = AllControls(f).OfType(Of Button).Where(Function(b) b.Visible).ToList
-                                   Dim pick As Button = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" Or b.Text = "OK" Or b.Name = "OK_Button")
+                                   Dim pick As Button = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = button Or b.Text = "OK" Or b.Name = "OK_Button")
                                    If pick Is Nothing Then f.Close() Else pick.PerformClick()
                                Next
                            End Sub
@@ -370,5 +370,64 @@ Public Class ScanDatabaseTests
             End While
         End Using
         Assert.Equal({CInt(Module1.HitType.FP) & " " & extra.ToLower, CInt(Module1.HitType.mustkeep) & " " & keep.ToLower, CInt(Module1.HitType.FP) & " " & marked.ToLower, CInt(Module1.HitType.FP) & " " & more.ToLower}, rows)
+    End Sub
+
+    ' The editor reports a file it cannot read, asks before unsaved changes are lost (after an
+    ' Edit, on Load Default, on closing, where Cancel keeps it open), shows the list its radio
+    ' names after a load, and does not save over a session file.
+    <Fact>
+    Public Sub EditorAsksBeforeChangesAreLostAndSavesOnlyIntoAnFPList()
+        Dim first As String = Path.Combine(dir, "first.txt")
+        Dim keep As String = Path.Combine(dir, "keep.txt")
+        Dim notes As String = Path.Combine(dir, "notes.txt")
+        Dim session As String = Path.Combine(dir, "session.ss3")
+        File.WriteAllText(notes, "not a database")
+        Module1.EncryptFPdb = Module1.EncryptScanBy.BLAH
+        Module1.cnnFP = SQL.createFPhandle(session)
+        Assert.True(SQL.AddGlobalFP(first, PathUtil.path2glob(first), "AA"))
+        SQL.AddMustKeep(keep, PathUtil.path2glob(keep), "BB")
+        Module1.cnnFP.Close()
+        Dim fpdb As String = Path.Combine(dir, "ignore.ssfp")
+        Module1.cnnFP = SQL.createFPhandle(fpdb)
+        Assert.True(SQL.AddGlobalFP(first, PathUtil.path2glob(first), "AA"))
+
+        Dim seen As New List(Of String)
+        Using editor As New FPEditor
+            editor.Show()
+            editor.FPTreeView.SelectedNode = Nothing
+            Invoke(editor, "edit_Click")
+            Using t As System.Windows.Forms.Timer = Answer(notes, seen)
+                Invoke(editor, "LoadToolStripMenuItem_Click")
+            End Using
+            Assert.Contains(seen, Function(m) m.Contains("Unable to load data from FP database"))
+            Assert.Equal(first.ToLower, editor.FPTreeView.Nodes(0).Text)
+            Assert.Equal(fpdb, editor.lbl_GlobFPdb_filename.Text)
+
+            editor.FPTreeView.SelectedNode = editor.FPTreeView.Nodes(0)
+            Using t As System.Windows.Forms.Timer = Answer("", seen)
+                Invoke(editor, "edit_Click")
+            End Using
+            Using t As System.Windows.Forms.Timer = Answer("", seen, "Cancel")
+                editor.Close()
+            End Using
+            Assert.True(editor.Visible)
+            seen.Clear()
+            Using t As System.Windows.Forms.Timer = Answer("", seen, "No")
+                Invoke(editor, "LoadDefaultFPdbToolStripMenuItem_Click")
+            End Using
+            Assert.Contains(seen, Function(m) m.Contains("save the changes"))
+
+            Using t As System.Windows.Forms.Timer = Answer(session, seen, "No")
+                editor.radio_MK.Checked = True
+                Invoke(editor, "LoadToolStripMenuItem_Click")
+            End Using
+            editor.radio_FP.Checked = True
+            Assert.Equal(first.ToLower, editor.FPTreeView.Nodes(0).Text)
+            Using t As System.Windows.Forms.Timer = Answer("", seen)
+                Invoke(editor, "SaveCurrentToolStripMenuItem_Click")
+            End Using
+            Assert.Contains(seen, Function(m) m.Contains("Cannot currently update the FP list in a session file"))
+            editor.Hide()
+        End Using
     End Sub
 End Class

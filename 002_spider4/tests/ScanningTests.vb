@@ -548,10 +548,10 @@ Public Class ScanningTests
         Dim site As String = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/"
         probe.Stop()
         Dim pages As New Dictionary(Of String, String) From {
-            {"/", "<a href=""a.txt"">a</a> <a href=""sub/b.html"">b</a> <a href=""private/c.txt"">c</a>"},
+            {"/", "<a href=""a.txt"">a</a> <a href=""sub/b.html"">b</a> <a href=""private/c.txt"">c</a> <a href=""/top.txt"">t</a>"},
             {"/robots.txt", "User-agent: *" & vbLf & "Disallow: /private/" & vbLf},
             {"/a.txt", "SSN " & SSN}, {"/sub/b.html", "<p>Card " & CCN & "</p><a href=""deep.txt"">d</a>"},
-            {"/private/c.txt", "SSN " & SSN}, {"/sub/deep.txt", "SSN " & SSN}}
+            {"/private/c.txt", "SSN " & SSN}, {"/sub/deep.txt", "SSN " & SSN}, {"/top.txt", "SSN " & SSN}}
         Dim listener As New HttpListener
         listener.Prefixes.Add(site)
         listener.Start()
@@ -579,8 +579,8 @@ Public Class ScanningTests
             Using main As Form1 = NewMain()
                 main.toolstrip_run.PerformClick()
                 WaitForScanEnd(main)
-                ' deep.txt is two links away; private/ is closed by robots.txt.
-                Assert.Equal({site, site & "a.txt", site & "sub/b.html"}, Rows("SELECT path FROM files ORDER BY path"))
+                ' deep.txt is two links away; private/ is closed by robots.txt; /top.txt is rooted.
+                Assert.Equal({site, site & "a.txt", site & "sub/b.html", site & "top.txt"}, Rows("SELECT path FROM files ORDER BY path"))
                 Assert.Equal({SSN}, Rows("SELECT hitstring FROM hits WHERE path=@p", site & "a.txt"))
                 Assert.Equal({CCN}, Rows("SELECT hitstring FROM hits WHERE path=@p", site & "sub/b.html"))
                 Assert.True(main.resultsview.Nodes(0).Nodes.ContainsKey("file:" & site & "a.txt"))
